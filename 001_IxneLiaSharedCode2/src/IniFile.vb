@@ -1,0 +1,127 @@
+Imports System.Text
+
+''' <summary>
+''' Utility class for working with initialization files.
+''' </summary>
+''' <remarks></remarks>
+Public Class IniFile
+    ''' <summary>
+    ''' These are the ANSI entry points, so text outside the system code page does not round-trip.
+    ''' </summary>
+    Private Declare Function GetPrivateProfileString Lib "KERNEL32.DLL" Alias "GetPrivateProfileStringA" (ByVal lpAppName As String, _
+        ByVal lpKeyName As String, ByVal lpDefault As String, ByVal lpReturnedString As StringBuilder, _
+        ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+
+    Private Declare Function WritePrivateProfileString Lib "KERNEL32.DLL" Alias "WritePrivateProfileStringA" (ByVal lpAppName As String, _
+            ByVal lpKeyName As String, ByVal lpString As String, ByVal lpFileName As String) As Boolean
+
+    Private Declare Function GetPrivateProfileSection Lib "kernel32.dll" Alias "GetPrivateProfileSectionA" (ByVal lpAppName As String, ByVal lpReturnedString() As Byte, ByVal nSize As Integer, ByVal lpFileName As String) As Integer
+
+    'Set a whole ini section (See GetINISection)
+    Public Function SetINISection(ByVal section As String, ByVal ht As Hashtable) As Hashtable
+        Dim item As DictionaryEntry
+        For Each item In ht
+            With item
+                setIniParameter(section, CStr(.Key), CStr(.Value))
+            End With
+        Next
+    End Function
+
+    'Get a whole section of an ini file Eg: 
+    'ShellExecute
+    '  uses=rundll32.exe
+    '  command=
+    'Returns a Hashtable 
+    Public Function GetINISection(ByVal section As String) As Hashtable
+        Dim ht As New Hashtable()
+        Dim listPointer As Integer
+        ' The bounds are 0 to 32768, so the buffer holds 32769 bytes and 32768 is passed as its
+        ' size.
+        Dim sList(1024 * 32) As Byte
+        Dim nSize As Integer
+
+        ' The result is null-separated "key=value" entries. The count excludes the final
+        ' terminating null.
+        nSize = GetPrivateProfileSection(section, sList, sList.GetUpperBound(0), fileLoc)
+
+        If nSize > 0 Then
+            Dim sb As New StringBuilder()
+
+            For listPointer = 0 To (nSize - 1)
+                ' Each byte maps straight to the code point of the same value, so 0xE9 becomes
+                ' U+00E9 and multi-byte ANSI characters come apart.
+                If Not sList(listPointer) = 0 Then
+                    sb.Append(ChrW(sList(listPointer)))
+                Else
+                    'split this key=value pair into separate things, then add to hash table
+                    If sb.Length > 0 Then
+                        ' An entry without "=" gives IndexOf -1, and then Substring throws
+                        ' ArgumentOutOfRangeException.
+                        Dim key As String = sb.ToString.Substring(0, sb.ToString.IndexOf("="))
+                        ' The split is at the first "=", so "a=b=c" yields key "a" and value
+                        ' "b=c".
+                        Dim value As String = sb.ToString.Substring(sb.ToString.IndexOf("=") + 1)
+
+                        ' Hashtable.Add throws ArgumentException on a duplicate key.
+                        ht.Add(key, value)
+
+                        sb = New StringBuilder
+                    End If
+                End If
+            Next
+        End If
+
+        Return ht
+
+    End Function
+
+
+    ''' <summary>
+    ''' With no full path, Windows resolves the file name against the Windows directory.
+    ''' </summary>
+    Private fileLoc As String
+    Public Sub New(ByVal filePath As String)
+        fileLoc = filePath
+
+    End Sub
+
+    Public Sub New()
+        fileLoc = ""
+
+    End Sub
+
+    Public Property filePath() As String
+        Get
+            Return fileLoc
+        End Get
+        Set(ByVal value As String)
+            fileLoc = value
+        End Set
+    End Property
+
+    Public Function getIniParameter(ByVal section As String, ByVal parameter As String) As String
+        Return getIniParameter(section, parameter, Nothing)
+    End Function
+
+    Public Function getIniParameter(ByVal section As String, ByVal parameter As String, ByVal defaultValue As String) As String
+        ' Values longer than 255 characters come back truncated.
+        Dim sb As StringBuilder = New StringBuilder(256)
+        Dim temp As String = ""
+        ' The default passed is "", so a missing key and a present but empty value both copy 0
+        ' characters and return defaultValue.
+        If GetPrivateProfileString(section, parameter, temp, sb, sb.Capacity, fileLoc) <> 0 Then
+            Return sb.ToString
+        Else
+            Return defaultValue
+        End If
+    End Function
+
+    ''' <summary>
+    ''' Per the Win32 API, a Nothing newValue deletes the key and a Nothing parameter deletes the
+    ''' whole section.
+    ''' </summary>
+    Public Function setIniParameter(ByVal section As String, ByVal parameter As String, ByVal newValue As String) As Boolean
+        Return WritePrivateProfileString(section, parameter, newValue, fileLoc)
+    End Function
+
+End Class

@@ -1,0 +1,17 @@
+Partial Public Class Enumerations2
+    ''' <summary>
+    ''' Member names become thread names through ToString, for example "Captions_ReadFiles".
+    ''' Renaming a member renames its threads.
+    ''' </summary>
+    Public Enum HandlerType
+        ''' <summary>
+        ''' This indicates the handler is for Speech files.
+        ''' </summary>
+        Speech
+        ''' <summary>
+        ''' This indicates the handler is for Captions files.
+        ''' </summary>
+        Captions
+        Dbase
+    End Enum
+End Class
