@@ -504,7 +504,7 @@ Public Class FileUtil
     ''  needed to set the access control since the folder is getting inserted with access denied.
     Public Overloads Shared Sub setAccessControlToFolderorFile(ByVal filePath As String)
         If (Not String.IsNullOrEmpty(filePath) AndAlso Directory.Exists(filePath)) Then
-            Dim dSecurity As Security.AccessControl.DirectorySecurity = Directory.GetAccessControl(filePath)
+            Dim dSecurity As System.Security.AccessControl.DirectorySecurity = Directory.GetAccessControl(filePath)
             Log.logEvent("Setting Full access control to folder" & filePath)
             Dim everyoneAccount As System.Security.Principal.NTAccount = New System.Security.Principal.NTAccount("everyone")
 

@@ -17,6 +17,14 @@ Public Class LogFile
     Public Enum LogLevel
         Essential = 0
         Verbose = 1
+        ' The names the other parts log with; each is written as Essential or Verbose.
+        INFO = Essential
+        [ERROR] = Essential
+        LOG_ESSENTIAL = Essential
+        DEBUG = Verbose
+        PROD_DEBUG = Verbose
+        Detailed = Verbose
+        LOG_VERBOSE = Verbose
     End Enum
 
 

@@ -14,7 +14,7 @@ Public Class ProxyUtil
         replacementProxy = Nothing
     End Sub
 
-    Public Shared Function SetProxy(ByVal proxy As WebProxy) As WebProxy
+    Public Shared Function SetProxy(ByVal proxy As IWebProxy) As IWebProxy
         Call setProxyProperties()
 
         ' With no proxy.ini or no proxyHost, the caller's own instance comes back unchanged.

@@ -1,7 +1,6 @@
 Imports System.IO
 Imports ICSharpCode.SharpZipLib.Zip
 Imports System
-Imports System.IO.Compression
 Imports ICSharpCode.SharpZipLib.GZip
 
 Public Class ZipUtil

@@ -504,3 +504,10 @@ Public Class WordController2016
 #End Region
 
 End Class
+
+''' <summary>
+''' Controller for Word 2013, which opens, saves and downgrades documents as Word 2010 does.
+''' </summary>
+Public Class WordController2013
+	Inherits WordController2010
+End Class

@@ -1,5 +1,5 @@
 Imports IxneLia.SharedCode2
-Imports IxneLia.SharedCode2.Enumerations
+Imports IxneLia.WordController2.Enumerations
 
 Public MustInherit Class WordController2
     ''' <summary>

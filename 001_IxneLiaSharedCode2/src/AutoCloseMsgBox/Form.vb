@@ -18,7 +18,7 @@ Partial Public Class Form
     Private _defaultBttn As DefaultBttn
     Private _autoCloseStartAt As Integer = 30
     Private _autoCloseCounter As Integer
-    Private _focusOnClose As FocusOnClose = FocusOnClose.Default
+    Private _focusOnClose As FocusOnClose = AutoCloseMsgBox.FocusOnClose.Default
     Private _lastFocusOn As Control
     
     Public Sub New()
@@ -38,31 +38,31 @@ Partial Public Class Form
             _dialogType = value
 
             Select Case value
-                Case DialogType.Question
+                Case AutoCloseMsgBox.DialogType.Question
                     panelOkButton.Visible = False
-                    Buttons = Buttons.YesNo
+                    Buttons = AutoCloseMsgBox.Buttons.YesNo
 
                     ' DialogType overwrites FocusOnClose, so a custom value must be set after it.
-                    FocusOnClose = FocusOnClose.NoBttn
+                    FocusOnClose = AutoCloseMsgBox.FocusOnClose.NoBttn
                     FutureIgnoreText = "Do not ask me this question again."
                     CancelButton = cmdNo
 
                 ' Reuses the Yes and No buttons with new captions, so Ok reports Result.Yes and
                 ' Cancel reports Result.No.
-                Case DialogType.OkCancel
+                Case AutoCloseMsgBox.DialogType.OkCancel
                     panelOkButton.Visible = False
-                    Buttons = Buttons.YesNo
-                    FocusOnClose = FocusOnClose.NoBttn
+                    Buttons = AutoCloseMsgBox.Buttons.YesNo
+                    FocusOnClose = AutoCloseMsgBox.FocusOnClose.NoBttn
 
                     FutureIgnoreText = "Do not show this dialog again."
                     CancelButton = cmdNo
                     cmdNo.Text = "Cancel"
                     cmdYes.Text = "Ok"
 
-                Case DialogType.OkOnly
+                Case AutoCloseMsgBox.DialogType.OkOnly
                     panelYesNoButtons.Visible = False
-                    Buttons = Buttons.Ok
-                    FocusOnClose = FocusOnClose.OkBttn
+                    Buttons = AutoCloseMsgBox.Buttons.Ok
+                    FocusOnClose = AutoCloseMsgBox.FocusOnClose.OkBttn
 
                     FutureIgnoreText = "Do not show this dialog again."
                     AcceptButton = cmdOk
@@ -77,9 +77,9 @@ Partial Public Class Form
     Public WriteOnly Property Buttons() As Buttons
         Set(ByVal value As Buttons)
             Select Case value
-                Case Buttons.Ok
+                Case AutoCloseMsgBox.Buttons.Ok
                     panelYesNoButtons.Enabled = False
-                Case Buttons.YesNo
+                Case AutoCloseMsgBox.Buttons.YesNo
                     panelOkButton.Enabled = False
                 Case Else
 
@@ -90,16 +90,16 @@ Partial Public Class Form
     Public WriteOnly Property IconType() As IconType
         Set(ByVal value As IconType)
             Select Case value
-                Case IconType.Critical
+                Case AutoCloseMsgBox.IconType.Critical
                     pictureMsgType.Icon = iconutil.msgboxcritical
-                Case IconType.Exclamation
+                Case AutoCloseMsgBox.IconType.Exclamation
                     pictureMsgType.Icon = iconutil.msgboxexclamation
-                Case IconType.Info
+                Case AutoCloseMsgBox.IconType.Info
                     pictureMsgType.Icon = iconutil.msgboxinfo
-                Case IconType.Question
+                Case AutoCloseMsgBox.IconType.Question
                     pictureMsgType.Icon = iconutil.msgboxquestion
                 ' Leaves whatever icon is already shown.
-                Case IconType.UpdateAgent
+                Case AutoCloseMsgBox.IconType.UpdateAgent
 
                 Case Else
                     pictureMsgType.Icon = iconutil.msgboxinfo
@@ -143,13 +143,13 @@ Partial Public Class Form
 
         'set focus to which button
         Select Case _defaultBttn
-            Case DefaultBttn.No
+            Case AutoCloseMsgBox.DefaultBttn.No
                 cmdNo.Select()
                 cmdNo.Focus()
-            Case DefaultBttn.Yes
+            Case AutoCloseMsgBox.DefaultBttn.Yes
                 cmdYes.Select()
                 cmdYes.Focus()
-            Case DefaultBttn.Ok
+            Case AutoCloseMsgBox.DefaultBttn.Ok
                 cmdOk.Select()
                 cmdOk.Focus()
             Case Else
@@ -224,11 +224,11 @@ Partial Public Class Form
 
             'set focus to which button
             Select Case _focusOnClose
-                Case FocusOnClose.NoBttn
+                Case AutoCloseMsgBox.FocusOnClose.NoBttn
                     cmdNo.Focus()
-                Case FocusOnClose.OkBttn
+                Case AutoCloseMsgBox.FocusOnClose.OkBttn
                     cmdOk.Focus()
-                Case FocusOnClose.YesBttn
+                Case AutoCloseMsgBox.FocusOnClose.YesBttn
                     cmdYes.Focus()
                 Case Else
                     'nothing

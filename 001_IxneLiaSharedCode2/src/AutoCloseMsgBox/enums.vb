@@ -9,6 +9,8 @@ Namespace AutoCloseMsgBox
         NoBttn = 1
         OkBttn = 2
         [Default] = 3
+        PYesButton = YesBttn
+        PNoButton = NoBttn
     End Enum
 
     Public Enum Buttons
@@ -35,6 +37,7 @@ Namespace AutoCloseMsgBox
         Question
         OkOnly
         OkCancel
+        YesNo = Question
     End Enum
 
     Public Enum Result
@@ -46,6 +49,11 @@ Namespace AutoCloseMsgBox
         OkAndFutureIgnore
         AutoClose
         AutoCloseAndFutureIgnore
+        ' Names the update notice reads: P is a plain answer, the others had "ignore" ticked.
+        PYes = Yes
+        PNo = No
+        PTimeoutYes = AutoClose
+        PTimeoutNo = AutoCloseAndFutureIgnore
     End Enum
 
 End Namespace

@@ -80,7 +80,7 @@ Public Class DisplayError
         ' The type is matched by its full-name string, so this assembly needs no reference to
         ' WordController. The "+" marks a nested class in a .NET type name. The outer exception is
         ' checked first, so a Word exception is recognized even when it wraps another exception.
-        If exc.GetType.FullName = "IxneLia.WordController.WordController+WordCommunicationException" Then
+        If exc.GetType.FullName = "IxneLia.WordController2.WordController2+WordCommunicationException" Then
             exType = exc.GetType
         Else
             'there was an inner exception;
@@ -96,7 +96,7 @@ Public Class DisplayError
 
 
         'determine what type of exception was thrown (if any)
-        If exType.FullName = "IxneLia.WordController.WordController+WordCommunicationException" Then
+        If exType.FullName = "IxneLia.WordController2.WordController2+WordCommunicationException" Then
             'the user probably needs to kill the instance of Word
             Dim msg As MessageBoxArgs = New MessageBoxArgs()
 
