@@ -10,6 +10,8 @@ dotnet build IxneLia.sln -nologo -v q
 
 ASSEMBLIES=(
   001_IxneLiaSharedCode2/src/bin/Debug/IxneLia.SharedCode2.dll
+  003_EncodedPasswordGenerator/src/bin/Debug/EncodedPasswordGenerator.exe
+  006_SlingshotSvc/src/bin/Debug/SlingshotSvc.exe
 )
 RUNNER=$(ls -d ~/.nuget/packages/nunit.runners/2.6.4/tools)/nunit-console.exe
 OUT=.ci/out
