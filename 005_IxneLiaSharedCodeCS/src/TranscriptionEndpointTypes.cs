@@ -910,4 +910,7 @@ public class Account
 public class VoiceRequestStatus : RequestStatus
 {
     public Voice voice;
+
+    /// <summary>Values of status for a voice request (SUCCESS as the server sends it).</summary>
+    public enum Code { VOICE_SUCCESS = 0 }
 }

@@ -300,12 +300,12 @@ namespace IxneLia.SharedCodeCS.UpdateAgentLib
 
                 f.ShowDialog();
 
-                // Yes and No set ignoreChecked; PYes and PNo leave it clear. On a timeout,
+                // YesAndFutureIgnore and NoAndFutureIgnore set ignoreChecked; PYes and PNo leave it clear. On a timeout,
                 // updateApp follows defaultToYesBttn whichever timeout result came back, and only
                 // PTimeoutNo sets ignoreChecked. Any other result leaves both false.
                 switch (f.Result)
                 {
-                    case Result.Yes:
+                    case Result.YesAndFutureIgnore:
                         e.ignoreChecked = true;
                         e.updateApp = true;
                         break;
@@ -313,7 +313,7 @@ namespace IxneLia.SharedCodeCS.UpdateAgentLib
                         e.ignoreChecked = false;
                         e.updateApp = true;
                         break;
-                    case Result.No:
+                    case Result.NoAndFutureIgnore:
                         e.ignoreChecked = true;
                         e.updateApp = false;
                         break;

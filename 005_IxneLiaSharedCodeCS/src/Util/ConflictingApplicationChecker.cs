@@ -48,7 +48,7 @@ namespace IxneLia.SharedCodeCS.Util {
     /// </summary>
     public override bool DoLoop() {
       foreach (string exe in conflictingApplications) {
-        if(WindowsUtil.isProcessRunning(exe)) {
+        if(IxneLia.SharedCode2.WindowsUtil.isProcessRunning(exe)) {
           Log.logEvent("Found conflicting application: " + exe);
           // One event is raised for each running program found, so a single pass can raise
           // several.

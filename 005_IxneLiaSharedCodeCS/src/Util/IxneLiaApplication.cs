@@ -376,7 +376,7 @@ namespace IxneLia.SharedCodeCS.Util
 				form.Close();
 				if( updateIxneLia )
 				{
-					if (!UpdateAgentUtil.LaunchUpdateAgent()) 
+					if (!IxneLia.SharedCodeCS.UpdateAgentLib.UpdateAgentUtil.LaunchUpdateAgent()) 
 					{
 						MessageBox.Show("Update Agent was not found in this computer. You must install Update Agent before you can apply any updates.");
 					}
@@ -474,7 +474,7 @@ namespace IxneLia.SharedCodeCS.Util
 			postActions.Add( macroDotPostAction );
 			postActions.Add( includeDirPostAction );
 
-			UpdateAgentUtil.registerApplication( AppName, AppVersion, AppDomain.CurrentDomain.BaseDirectory, postActions );
+			IxneLia.SharedCodeCS.UpdateAgentLib.UpdateAgentUtil.registerApplication( AppName, AppVersion, AppDomain.CurrentDomain.BaseDirectory, postActions );
 		}
 
 		private static String wordStartupDirectory;

@@ -12,6 +12,7 @@ namespace IxneLia.SharedCodeCS.WebService
     using IxneLia.SharedCodeCS.Entity.Reports;
     using IxneLia.SharedCodeCS.Entity.Voices;
     using IxneLia.SharedCodeCS.Util;
+    using MDT2TestAutomation.SoapReferences.TranscriptionEndpoint;
 
     public class TransWrapper
     {

@@ -5,6 +5,7 @@ using System.IO;
 using System.Xml;
 using System.Xml.Serialization;
 using IxneLia.SharedCode2;
+using IxneLia.SharedCodeCS.Util;
 using System.Windows.Forms;
 
 namespace IxneLia.SharedCodeCS.Entity.Score

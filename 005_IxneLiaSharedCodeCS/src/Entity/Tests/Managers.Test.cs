@@ -2,7 +2,6 @@ using System;
 using System.Windows.Forms;
 using NUnit.Framework;
 using IxneLia.SharedCode2;
-using IxneLia.SharedCodeCS.Application;
 using IxneLia.SharedCodeCS.Entity.Downloads;
 using IxneLia.SharedCodeCS.Util;
 using IxneLia.SharedCodeCS.Entity.Downloads.Tests;

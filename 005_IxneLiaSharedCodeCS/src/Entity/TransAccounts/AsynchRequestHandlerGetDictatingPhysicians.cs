@@ -49,7 +49,7 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts
             {
                 criteria.transAccounts[i] = transAccount.name;
 
-                SuperTransAccount superTransAccount = TransAccountManager.GetTransAccount(transAccount.name);
+                SuperTransAccount superTransAccount = Managers.TransAccountManager.GetTransAccount(transAccount.name);
 
                 // A missing or unparsable setting yields 0, which never beats the floor of 1000.
                 int newMaxRows = superTransAccount.Settings.GetSetting("DataSet.MaxResults.DictatingPhysicians", 0);

@@ -298,7 +298,7 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts
 		public AsynchRequestHandlerGetTransAccountSettings GetList(string transAccount)
 		{
 			AsynchRequestHandlerGetTransAccountSettings result = new AsynchRequestHandlerGetTransAccountSettings();
-			result.TransWrapper = TransAccountManager.transWrapper;
+			result.TransWrapper = Managers.TransAccountManager.transWrapper;
 			result.transAccount = transAccount;
 			result.TransAccountSettings = this;
 			return result;

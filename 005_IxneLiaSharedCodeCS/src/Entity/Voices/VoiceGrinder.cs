@@ -1,6 +1,7 @@
 using System;
 using System.Collections;
 using IxneLia.SharedCodeCS.Managers;
+using IxneLia.SharedCode2;
 using IxneLia.SharedCodeCS.Entity.Downloads;
 using IxneLia.SharedCodeCS.Entity.TransAccounts;
 using IxneLia.SharedCodeCS.Util;

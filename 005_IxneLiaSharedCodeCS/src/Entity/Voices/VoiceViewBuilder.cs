@@ -3,7 +3,6 @@ using System.Collections;
 
 using IxneLia.SharedCode2;
 using IxneLia.SharedCodeCS.Util;
-using IxneLia.SharedCodeCS.Entity.Managers;
 
 
 

@@ -2,7 +2,6 @@ using System;
 using System.Collections;
 
 using IxneLia.SharedCodeCS.Util;
-using IxneLia.SharedCodeCS.Entity.Managers;
 
 namespace IxneLia.SharedCodeCS.Entity.Voices
 {
@@ -184,7 +183,7 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 				// Only the list's count is checked, not its keys or values: any entry turns on the
 				// pool-visibility check. An account whose setting is 0 is excluded, and a missing
 				// setting counts as 1, which means visible.
-				if (TransAccountManager.GetTransAccount(sv.Voice.transAccount).Settings.GetSetting("NodeVisibility.Voice.Pool", 1) == 0)
+				if (Managers.TransAccountManager.GetTransAccount(sv.Voice.transAccount).Settings.GetSetting("NodeVisibility.Voice.Pool", 1) == 0)
 				{
 					return false;
 				}

@@ -123,13 +123,13 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts.Tests
             base.TestFixtureSetUp();
 
             // Initialize MD valviRel
-            TransAccountManager.TransAccountManagerEnabled = true;
+            Managers.TransAccountManagerEnabled = true;
 
             // Production initialization is used because we're actually testing stuff that uses remoted objects, etc.
-            IxneLiaController.Initialize();
+            Managers.Initialize();
 
             // Do the authentication
-            IxneLiaController.Authenticate(UserNameIxnelia, PasswordIxnelia);
+            Managers.Authenticate(UserNameIxnelia, PasswordIxnelia);
 
             // Matches the "aamt" account name used by every test, with the templates folder under
             // it.
@@ -148,7 +148,7 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts.Tests
         public void TestFixtureTearDown()
         {
             // Shutdown MD valviRel
-            IxneLiaController.Destroy();
+            Managers.Destroy();
         }
 
     }

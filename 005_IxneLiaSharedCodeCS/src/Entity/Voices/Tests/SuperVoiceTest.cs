@@ -8,7 +8,6 @@ using IxneLia.SharedCodeCS.Entity.Annotations;
 using IxneLia.SharedCodeCS.Entity.Downloads.Tests;
 using IxneLia.SharedCodeCS.Entity.Reports;
 using IxneLia.SharedCodeCS.Entity.TransAccounts;
-using IxneLia.SharedCodeCS.Application;
 
 namespace IxneLia.SharedCodeCS.Entity.Voices.Tests
 {

@@ -12,7 +12,6 @@ using IxneLia.SharedCodeCS.Entity.Reports;
 using IxneLia.SharedCodeCS.Entity.Downloads;
 using IxneLia.SharedCodeCS.Entity.Voices;
 using IxneLia.SharedCodeCS.UserInterface;
-using IxneLia.SharedCodeCS.Exception;
 using IxneLia.SharedCodeCS.WebService;
 using IxneLia.SharedCodeCS.Entity.Downloads.Tests;
 
@@ -316,52 +315,52 @@ namespace IxneLia.SharedCodeCS.Entity.Voices.Tests
         [Test, ExpectedException(typeof(DataException))]
         public void AutoSelect_Exception_NoVoiceToAutoselect()
         {
-            this.Managers.DownloadManager.AutoDownloader.Start();
+            Managers.DownloadManager.AutoDownloader.Start();
 
             // Any in-progress voice is forced to status 1 so the auto-select below cannot fail for
             // that reason.
-            SuperVoice inProgress = this.Managers.VoiceManager.SelectedView.GetInProgressVoice();
+            SuperVoice inProgress = Managers.VoiceManager.SelectedView.GetInProgressVoice();
             if (inProgress != null)
             {
                 inProgress.voice.status = 1;
             }
             Assert.IsNull(
-                this.Managers.VoiceManager.SelectedView.GetInProgressVoice());
+                Managers.VoiceManager.SelectedView.GetInProgressVoice());
 
             AsynchRequestHandlerAutoSelect auto = new AsynchRequestHandlerAutoSelect();
             // With zero retries and nothing in progress, the handler is expected to throw
             // DataException.
             auto.MaxRetries = 0;
-            auto.SelectedView = this.Managers.VoiceManager.SelectedView;
-            auto.ReservedView = this.Managers.VoiceManager.ReservedView;
-            auto.PreferredView = this.Managers.VoiceManager.PreferredView;
-            auto.PoolView = this.Managers.VoiceManager.PoolView;
+            auto.SelectedView = Managers.VoiceManager.SelectedView;
+            auto.ReservedView = Managers.VoiceManager.ReservedView;
+            auto.PreferredView = Managers.VoiceManager.PreferredView;
+            auto.PoolView = Managers.VoiceManager.PoolView;
             auto.DoCall();
 
             // Not reached when the expected exception is thrown; fixture teardown destroys the
             // managers.
-            this.Managers.Destroy();
+            Managers.Destroy();
         }
         
         [Test, ExpectedException(typeof(DataException))]
         public void AutoSelect_Exception_VoiceAlreadyInProgress()
         {
-            this.Managers.DownloadManager.AutoDownloader.Start();
-            this.Managers.Grind(PrimaryMockDownloadBatch);
-            SuperVoice autoMock = (SuperVoice)this.Managers.VoiceManager.SelectedView[0];
+            Managers.DownloadManager.AutoDownloader.Start();
+            Managers.Grind(PrimaryMockDownloadBatch);
+            SuperVoice autoMock = (SuperVoice)Managers.VoiceManager.SelectedView[0];
             // Status 5 is what GetInProgressVoice treats as in progress, as VoiceSelectedViewTest
             // shows; auto-select then throws DataException even with retries.
             autoMock.voice.status = 5;//mock in progress voice
 
             AsynchRequestHandlerAutoSelect auto = new AsynchRequestHandlerAutoSelect();
             auto.MaxRetries = 10;
-            auto.SelectedView = this.Managers.VoiceManager.SelectedView;
-            auto.ReservedView = this.Managers.VoiceManager.ReservedView;
-            auto.PreferredView = this.Managers.VoiceManager.PreferredView;
-            auto.PoolView = this.Managers.VoiceManager.PoolView;
+            auto.SelectedView = Managers.VoiceManager.SelectedView;
+            auto.ReservedView = Managers.VoiceManager.ReservedView;
+            auto.PreferredView = Managers.VoiceManager.PreferredView;
+            auto.PoolView = Managers.VoiceManager.PoolView;
             auto.DoCall();
             
-            this.Managers.Destroy();
+            Managers.Destroy();
         }
 
         [Test]
@@ -530,35 +529,35 @@ namespace IxneLia.SharedCodeCS.Entity.Voices.Tests
         public void Grind_ModifiedOnly()
         {
             // Run a standard grind
-            this.Managers.Grind(this.PrimaryMockDownloadBatch);
+            Managers.Grind(this.PrimaryMockDownloadBatch);
 
             // Now re-grind out the same batch of modified voices. It should have no effect
-            this.Managers.VoiceManager.GrindPartial(this.PrimaryMockDownloadBatch.ModifiedVoices);
+            Managers.VoiceManager.GrindPartial(this.PrimaryMockDownloadBatch.ModifiedVoices);
         }
 
         [Test]
         public void GrindAndPartialGrind()
         {
-            this.Managers.Destroy();
-            this.Managers.TransAccountManagerEnabled = true;
-            this.Managers.VoiceManagerEnabled = true;
-            this.Managers.DownloadManagerEnabled = true;
-            this.Managers.Initialize();
+            Managers.Destroy();
+            Managers.TransAccountManagerEnabled = true;
+            Managers.VoiceManagerEnabled = true;
+            Managers.DownloadManagerEnabled = true;
+            Managers.Initialize();
             // The same user and batch as BuildCandidateList: 876 preferred and 64 pool.
-            this.Managers.userId = 2319;
-            this.Managers.Grind(this.PrimaryMockDownloadBatch);
+            Managers.userId = 2319;
+            Managers.Grind(this.PrimaryMockDownloadBatch);
 
-            VoicePreferredView preferredView = this.Managers.VoiceManager.PreferredView;
-            VoicePoolView poolView = this.Managers.VoiceManager.PoolView;
+            VoicePreferredView preferredView = Managers.VoiceManager.PreferredView;
+            VoicePoolView poolView = Managers.VoiceManager.PoolView;
 
-            Assert.AreEqual(876, this.Managers.VoiceManager.PreferredView.Count);
-            Assert.AreEqual(64, this.Managers.VoiceManager.PoolView.Count);
+            Assert.AreEqual(876, Managers.VoiceManager.PreferredView.Count);
+            Assert.AreEqual(64, Managers.VoiceManager.PoolView.Count);
 
             // An empty partial grind must leave both view counts untouched.
-            this.Managers.VoiceManager.GrindPartial(new KeyedList());
+            Managers.VoiceManager.GrindPartial(new KeyedList());
 
-            Assert.AreEqual(876, this.Managers.VoiceManager.PreferredView.Count);
-            Assert.AreEqual(64, this.Managers.VoiceManager.PoolView.Count);
+            Assert.AreEqual(876, Managers.VoiceManager.PreferredView.Count);
+            Assert.AreEqual(64, Managers.VoiceManager.PoolView.Count);
         }
         #endregion
 
@@ -582,7 +581,7 @@ namespace IxneLia.SharedCodeCS.Entity.Voices.Tests
             Assert.IsFalse(this.receivedRefreshViewsStartedEvent);
             Assert.IsFalse(this.receivedRefreshViewsCompletedEvent);
             // Sorting the pool alone must raise both refresh events, but no update events.
-            this.Managers.VoiceManager.SortPool(SortCriteria.SortFields.DictatingName, SortCriteria.SortDirections.Ascending);
+            Managers.VoiceManager.SortPool(SortCriteria.SortFields.DictatingName, SortCriteria.SortDirections.Ascending);
             Assert.IsTrue(this.receivedRefreshViewsStartedEvent);
             Assert.IsTrue(this.receivedRefreshViewsCompletedEvent);
         }
@@ -592,13 +591,13 @@ namespace IxneLia.SharedCodeCS.Entity.Voices.Tests
         {
             Assert.IsFalse(this.receivedRefreshViewsStartedEvent);
             Assert.IsFalse(this.receivedRefreshViewsCompletedEvent);
-            Assert.IsNull(this.Managers.VoiceManager.PhysicianFilter);
-            Assert.IsNull(this.Managers.VoiceManager.AccountFilter);
+            Assert.IsNull(Managers.VoiceManager.PhysicianFilter);
+            Assert.IsNull(Managers.VoiceManager.AccountFilter);
             // Filtering with empty strings replaces the initial null filters with "" and triggers
             // a view refresh.
-            this.Managers.VoiceManager.FilterPool("", "");
-            Assert.AreEqual("", this.Managers.VoiceManager.PhysicianFilter);
-            Assert.AreEqual("", this.Managers.VoiceManager.AccountFilter);
+            Managers.VoiceManager.FilterPool("", "");
+            Assert.AreEqual("", Managers.VoiceManager.PhysicianFilter);
+            Assert.AreEqual("", Managers.VoiceManager.AccountFilter);
             Assert.IsTrue(this.receivedRefreshViewsStartedEvent);
             Assert.IsTrue(this.receivedRefreshViewsCompletedEvent);
         }

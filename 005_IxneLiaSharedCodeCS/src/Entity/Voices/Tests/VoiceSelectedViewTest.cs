@@ -8,7 +8,6 @@ using IxneLia.SharedCodeCS.Entity.Reports;
 using IxneLia.SharedCodeCS.Entity.Downloads;
 using IxneLia.SharedCodeCS.Entity.Voices;
 using IxneLia.SharedCodeCS.UserInterface;
-using IxneLia.SharedCodeCS.Exception;
 using IxneLia.SharedCodeCS.WebService;
 using IxneLia.SharedCodeCS.Entity.Downloads.Tests;
 

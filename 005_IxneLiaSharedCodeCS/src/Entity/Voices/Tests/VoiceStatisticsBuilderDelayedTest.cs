@@ -9,7 +9,6 @@ using IxneLia.SharedCodeCS.Entity;
 using IxneLia.SharedCodeCS.Entity.Reports;
 using IxneLia.SharedCodeCS.Entity.Downloads;
 using IxneLia.SharedCodeCS.Entity.Voices;
-using IxneLia.SharedCodeCS.Exception;
 
 using IxneLia.SharedCodeCS.WebService;
 

@@ -2,7 +2,6 @@ using System;
 using System.Linq;
 using System.Text;
 using System.IO;
-using IxneLia.SharedCodeCS.Entity.Managers;
 
 namespace SharedCodeCS.Entity.Orders
 {
