@@ -1,0 +1,55 @@
+Imports NUnit.Framework
+
+<TestFixture()> Public Class ConfigTest
+    Inherits TempFolderTest
+
+    ''' <summary>
+    ''' Settings go through IniFile into Config.ini and come back as text, numbers, Booleans and
+    ''' enums, with the default where a key is missing or does not parse.
+    ''' </summary>
+    <Test()> Public Sub SettingsReadAndWritten()
+        Config.SetSetting("App", "Name", "Sample")
+        Config.SetSetting("App", "Count", "12")
+        Config.SetSetting("App", "Visible", "True")
+        Config.SetSetting("LogFile", "Level", "Essential")
+        Config.SetSetting("LogFile", "AutoClean", Config.BooleanToYesNoOption(False).ToString())
+
+        Assert.AreEqual("Sample", New IniFile(Config.GetFilename()).GetINISection("App")("Name"))
+        Assert.AreEqual("Sample", Config.getSetting("App", "Name"))
+        Assert.IsNull(Config.getSetting("App", "Missing"))
+        Assert.AreEqual("none", Config.getSetting("App", "Missing", "none"))
+        Assert.AreEqual(12, Config.getIntegerSetting("App", "Count", 5))
+        Assert.AreEqual(5, Config.getIntegerSetting("App", "Name", 5))
+        Assert.IsTrue(Config.getBooleanSetting("App", "Visible", False))
+        Assert.AreEqual(LogFile.LogLevel.Essential, Config.getEnumSetting("LogFile", "Level", GetType(LogFile.LogLevel), LogFile.LogLevel.Verbose))
+        Assert.AreEqual(LogFile.LogLevel.Verbose, Config.getEnumSetting("App", "Name", GetType(LogFile.LogLevel), LogFile.LogLevel.Verbose))
+        Assert.IsFalse(Config.YesNoOptionToBoolean(Config.getYesNoSetting("LogFile", "AutoClean", Config.YesNoOption.Yes)))
+    End Sub
+
+    ''' <summary>
+    ''' ProxyUtil builds a WebProxy from proxy.ini and keeps it. The file's place is fixed in the
+    ''' application's folder under CommonApplicationData, so the test points ProxyUtil's private
+    ''' file name at a proxy.ini in the temp folder for its duration.
+    ''' </summary>
+    <Test()> Public Sub ProxyFromProxyIni()
+        Dim proxyIni As String = IO.Path.Combine(TempDir, "proxy.ini")
+        Dim ini As New IniFile(proxyIni)
+        ini.setIniParameter("Proxy", "proxyHost", "proxy.example")
+        ini.setIniParameter("Proxy", "proxyPort", "3128")
+
+        Dim field As Reflection.FieldInfo = GetType(ProxyUtil).GetField("filename", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
+        Dim usual As Object = field.GetValue(Nothing)
+        Try
+            field.SetValue(Nothing, proxyIni)
+            ProxyUtil.ResetProxy()
+            Dim own As New Net.WebProxy()
+            Dim built As Net.WebProxy = ProxyUtil.SetProxy(own)
+            Assert.AreEqual("http://proxy.example:3128/", built.Address.AbsoluteUri)
+            Assert.AreSame(built, ProxyUtil.GetReplacementProxy())
+        Finally
+            field.SetValue(Nothing, usual)
+            ProxyUtil.ResetProxy()
+        End Try
+    End Sub
+
+End Class
