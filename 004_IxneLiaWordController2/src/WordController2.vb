@@ -35,7 +35,7 @@ Public MustInherit Class WordController2
 
     'Allows us to capture errors that hange on a dialog... Word is smart. It does not allow us to do anything until the dialog is closed.
     'We have to be sneakier than that.
-    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (ByVal lpClassName As String, ByVal lpWindowName As String) As Integer
+    Public Declare Function FindWindow Lib "user32" Alias "FindWindowA" (<MarshalAs(UnmanagedType.LPStr)> ByVal lpClassName As String, <MarshalAs(UnmanagedType.LPStr)> ByVal lpWindowName As String) As Integer
     Private Const VK_ESCAPE As Byte = &H1B
     Public Declare Sub keybd_event Lib "user32" (ByVal bVk As Byte, ByVal bScan As Byte, ByVal dwFlags As Integer, ByVal dwExtraInfo As Integer)
     Public Declare Function SetForegroundWindow Lib "user32" (ByVal hwnd As Integer) As Integer
