@@ -210,8 +210,7 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
 
         /// <summary>
         /// Nested objects are taken from r by reference, not copied. Later edits through this
-        /// wrapper therefore also change r's physicians, order, patient and so on. r.order must be
-        /// non-null.
+        /// wrapper therefore also change r's physicians, order, patient and so on.
         /// </summary>
         private void setReportMember(Report r)
         {
@@ -219,8 +218,11 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
             this.report = new ReportEx();
             this.report.dictating = r.dictating;
             this.report.order = r.order;
+            if (r.order != null)
+            {
             this.report.order.orderingPhysician = r.order.orderingPhysician;
             this.report.order.patient = r.order.patient;
+            }
             this.report.originalTranscriptionist = r.originalTranscriptionist;
             this.report.patient = r.patient;
             this.report.reportHistory = r.reportHistory;
