@@ -10,6 +10,7 @@ dotnet build IxneLia.sln -nologo -v q
 
 ASSEMBLIES=(
   001_IxneLiaSharedCode2/src/bin/Debug/IxneLia.SharedCode2.dll
+  004_IxneLiaWordController2/src/bin/Debug/IxneLia.WordController2.dll
   003_EncodedPasswordGenerator/src/bin/Debug/EncodedPasswordGenerator.exe
   006_SlingshotSvc/src/bin/Debug/SlingshotSvc.exe
 )

@@ -316,7 +316,7 @@ Public Class FileUtil
             Return ""
         End If
 
-        Dim LastSlash As Integer = PathFileName.LastIndexOf("\")
+        Dim LastSlash As Integer = PathFileName.LastIndexOfAny(New Char() {"\"c, "/"c})
         If LastSlash > 0 Then
             Return PathFileName.Substring(LastSlash + 1)
         Else : Return PathFileName
