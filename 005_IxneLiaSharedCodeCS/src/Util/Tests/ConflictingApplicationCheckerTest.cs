@@ -85,5 +85,26 @@ namespace IxneLia.SharedCodeCS.Util.Tests
         } // DoLoop_ConflictingApplicationDoesNotExist
 
 
+        [Test]
+        public void DoLoop_RunningProgramIsReported()
+        {
+            applicationConflictCount = 0;
+
+            ConflictingApplicationChecker cac = new ConflictingApplicationChecker();
+            cac.ApplicationConflict += new ConflictingApplicationChecker.ApplicationConflictEventHandler(this.cac_ApplicationConflict);
+
+            // This very program is running, on any system.
+            cac.ConflictingApplications.Add(System.Diagnostics.Process.GetCurrentProcess().ProcessName);
+            cac.SleepMilliseconds = 100;
+            cac.Start();
+            // Up to 5 s for the first pass: listing the processes can be slow the first time.
+            for (int i = 0; i < 50 && applicationConflictCount == 0; i++)
+                Thread.Sleep(100);
+            cac.Stop();
+
+            Assert.IsTrue(applicationConflictCount > 0);
+        }
+
+
 	} // class
 } // namespace
