@@ -226,6 +226,10 @@ Public Interface IDateTreeNode
 	Function GetParentHandlerNode() As VoiceTreeNode
 End Interface
 
+' Marks a handler node; it has no parent to give.
+Public Interface IHandlerVoiceTreeNode
+End Interface
+
 #Region "VoiceTreeNode"
 
 ''' <summary>

@@ -13,5 +13,16 @@ Partial Public Class Enumerations2
         ''' </summary>
         Captions
         Dbase
+        ' The recorder handlers named by Handlers, the catalog files and the tree.
+        Olympus4000
+        Delimited
+        GenericVoiceTransporter
+        Olympus3000
+        Olympus330
+        SpeechMike
+        Grundig756FX
+        DVI
+        Other
+        Unknown
     End Enum
 End Class
