@@ -11,6 +11,8 @@ dotnet build IxneLia.sln -nologo -v q
 ASSEMBLIES=(
   001_IxneLiaSharedCode2/src/bin/Debug/IxneLia.SharedCode2.dll
   004_IxneLiaWordController2/src/bin/Debug/IxneLia.WordController2.dll
+  005_IxneLiaSharedCodeCS/src/bin/Debug/IxneLia.SharedCodeCS.dll
+  002_SlingshotCatalogViewer/src/bin/Debug/SlingshotCatalogViewer.exe
   003_EncodedPasswordGenerator/src/bin/Debug/EncodedPasswordGenerator.exe
   006_SlingshotSvc/src/bin/Debug/SlingshotSvc.exe
 )
@@ -24,6 +26,12 @@ mono "$OUT/ListTests.exe" "${ASSEMBLIES[@]}" | sort -u > "$OUT/all-tests.txt"
 sed -e 's/#.*//' -e 's/[[:space:]]*$//' -e '/^$/d' .ci/excluded-tests.txt > "$OUT/excluded.txt"
 awk 'NR==FNR { ex[$0]; next } { t = $0; for (e in ex) if (t == e || index(t, e ".") == 1) next; print }' \
   "$OUT/excluded.txt" "$OUT/all-tests.txt" > "$OUT/runlist.txt"
+
+# The transcription server stand-in (two nodes) for the tests that talk to the server.
+mono stubs/TranscriptionServer/bin/Debug/TranscriptionServer.exe --port 8189 --port 8190 > "$OUT/transcription-server.log" 2>&1 &
+SERVER=$!
+trap 'kill $SERVER 2>/dev/null' EXIT
+until (exec 3<>/dev/tcp/127.0.0.1/8189) 2>/dev/null; do sleep 0.2; done
 
 set +e
 xvfb-run -a mono "$RUNNER" "${ASSEMBLIES[@]}" -nologo -domain=Multiple \
