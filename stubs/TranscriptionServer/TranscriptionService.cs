@@ -11,7 +11,7 @@ using System.Threading;
 
 namespace TranscriptionServer
 {
-    public class TranscriptionService
+    public partial class TranscriptionService
     {
         // Fault codes the client's ExceptionUtil translates.
         public const int IdDoesNotExist = 200, InvalidPermissions = 203, Unauthenticated = 301;
