@@ -213,7 +213,7 @@ namespace TranscriptionServer
         public Voice[] getVoices(string String_1)
         {
             HashSet<string> worktypes = VoiceWorktypes();
-            return store.Voices.Select(v => v.Voice).Where(v => worktypes.Contains(v.worktype.id)
+            return store.Voices.Select(v => v.Voice).Where(v => worktypes.Contains(v.worktype.id) && !Revoked(v)
                 && (string.IsNullOrEmpty(String_1) ? v.status != 4 : Since(v.lastModifiedDate, String_1))).ToArray();
         }
 
@@ -233,7 +233,7 @@ namespace TranscriptionServer
         {
             HashSet<string> worktypes = VoiceWorktypes();
             worktypes.IntersectWith(arrayOfVoiceWorktype_1.Select(w => w.id));
-            return store.Voices.Select(v => v.Voice).Where(v => worktypes.Contains(v.worktype.id) && v.status != 4).ToArray();
+            return store.Voices.Select(v => v.Voice).Where(v => worktypes.Contains(v.worktype.id) && v.status != 4 && !Revoked(v)).ToArray();
         }
 
         public int getVoicesForVoiceWorktypesCount(VoiceWorktype[] arrayOfVoiceWorktype_1)
