@@ -35,6 +35,8 @@ namespace IxneLia.SharedCodeCS.WebService.Tests
 			string configFile = Path.Combine(TempFolder, "Config.ini");
 			File.WriteAllText(configFile, settings);
 			Config.setFilename(configFile);
+			// TransWrapper reads the cluster's address once, when the class is first used, which may be before this.
+			TransWrapper.clusterUrl = Config.getSetting("Cluster", "TransClusterURL", TransWrapper.clusterUrl);
 		}
 
 		[TestFixtureTearDown]
