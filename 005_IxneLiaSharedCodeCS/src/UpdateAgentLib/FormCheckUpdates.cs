@@ -357,7 +357,7 @@ namespace IxneLia.SharedCodeCS.UpdateAgentLib
 		#endregion
 	}
 
-	public class FormCheckUpdatesTest
+	public partial class FormCheckUpdatesTest
 	{
 	}
 }

@@ -312,6 +312,7 @@ namespace IxneLia.SharedCodeCS.Util
 				{
 					ApplicationSplash s = new ApplicationSplash();
 					s.AppTitle = ixneLiaApplicationInstance.getAppTitle();
+					s.AppName = ixneLiaApplicationInstance.getAppName();
 					s.Icon = AppIcon;
 					s.ConflictingApplications.AddRange( ixneLiaApplicationInstance.GetConflictingApplications() );
 					// The splash dialog runs the startup work. Any result other than OK means

@@ -1,0 +1,103 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Windows.Forms;
+using IxneLia.SharedCode2;
+using IxneLia.SharedCodeCS.Util;
+using IxneLia.SharedCodeCS.WebService.Tests;
+using NUnit.Framework;
+
+namespace IxneLia.SharedCodeCS.UI.Tests
+{
+	/// <summary>
+	/// 005's sample host started as its Main does (splash steps, main window, exiting form and
+	/// Destroy), with Word's stand-in and the transcription server stand-in, whose update list
+	/// for IxneLiaApplicationSample holds 1.0.1 and 1.0.2.
+	/// </summary>
+	[TestFixture]
+	public class SampleHostTest : StandInServerTest
+	{
+		/// <summary>The sample as its program runs it (that product name), installed at Version.</summary>
+		internal class Sample : IxneLiaApplicationSample
+		{
+			public string Version;
+			public override string AppVersionImpl { get { return Version; } }
+			public override string getAppName() { return "IxneLiaApplicationSample"; }
+		}
+
+		/// <summary>
+		/// Runs the host; a timer on this thread notes each window's caption once, answers No to
+		/// the update notice, closes the main window and any message box.
+		/// </summary>
+		List<string> Run(string version)
+		{
+			List<string> seen = new List<string>();
+			Timer timer = new Timer();
+			timer.Interval = 100;
+			timer.Tick += delegate
+			{
+				foreach (Form f in Application.OpenForms.Cast<Form>().ToList())
+				{
+					string name = f.GetType().Name + ":" + f.Text;
+					if (!seen.Contains(name)) seen.Add(name);
+					if (f is ApplicationSplash || f is FormAppExiting) continue;
+					if (f.Text == "Update Available")
+					{
+						seen.Add(f.Controls.Find("rtbMainText", true)[0].Text.Split('\n')[0]);
+						((Button)f.Controls.Find("cmdNo", true)[0]).PerformClick();
+					}
+					else
+						f.Close();
+				}
+			};
+			timer.Start();
+			IxneLiaApplication.TestMode = false;
+			Sample app = new Sample();
+			app.Version = version;
+			try
+			{
+				IxneLiaApplication.InitializeApplication(app);
+			}
+			finally
+			{
+				timer.Dispose();
+			}
+			return seen;
+		}
+
+		[Test, Timeout(60000)]
+		public void StartsToMainWindowAndCloses()
+		{
+			IxneLiaApplication.TransWrapper = null;
+			List<string> seen = Run("1.0.2");
+			Assert.AreEqual(new string[] { "ApplicationSplash:IxneLiaApplicationSample", "Form:IxneLiaApplicationSample" }, seen);
+			Assert.IsNotNull(IxneLiaApplication.TransWrapper.ServerUrl);
+			Assert.AreEqual(States.Stopped, IxneLiaApplication.ConflictingApplicationChecker.State);
+			Assert.IsFalse(IxneLiaApplication.TempDirectoryCleaner.DirectoryCleanerRunning);
+		}
+
+		[Test, Timeout(60000)]
+		public void UpdateWaitingShowsNoticeThenMainWindow()
+		{
+			List<string> seen = Run("1.0.1");
+			Assert.AreEqual(new string[] { "ApplicationSplash:IxneLiaApplicationSample", "Form:Update Available",
+				"A new version of the IxneLiaApplicationSample software is available. ", "Form:IxneLiaApplicationSample" }, seen);
+		}
+
+		[Test, Timeout(60000)]
+		public void FailingStepShowsFatalError()
+		{
+			Config.SetSetting("Word", "AllowWord2016", "False");
+			try
+			{
+				List<string> seen = Run("1.0.2");
+				Assert.AreEqual(new string[] { "ApplicationSplash:IxneLiaApplicationSample",
+					"MessageBoxForm:MS Word Not Found", "MessageBoxForm:IxneLiaApplicationSample" }, seen);
+			}
+			finally
+			{
+				Config.SetSetting("Word", "AllowWord2016", null);
+			}
+		}
+	}
+}
