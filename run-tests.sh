@@ -34,7 +34,8 @@ trap 'kill $SERVER 2>/dev/null' EXIT
 until (exec 3<>/dev/tcp/127.0.0.1/8189) 2>/dev/null; do sleep 0.2; done
 
 set +e
-xvfb-run -a mono "$RUNNER" "${ASSEMBLIES[@]}" -nologo -domain=Multiple \
+# A test still running after two minutes fails rather than holding up the run.
+timeout 3000 xvfb-run -a mono "$RUNNER" "${ASSEMBLIES[@]}" -nologo -domain=Multiple -timeout=120000 \
   -runlist="$OUT/runlist.txt" -result="$OUT/TestResult.xml" > "$OUT/nunit.log" 2>&1
 set -e
 grep -E "^(Tests run|[0-9]+\) )" "$OUT/nunit.log" || true
