@@ -39,6 +39,13 @@ namespace TranscriptionServer
         public Template Template;
     }
 
+    /// <summary>The routing slips of one order (named in the data file by its id).</summary>
+    public class OrderRoutingSlip
+    {
+        public Order Order;
+        [XmlElement("RoutingSlip")] public RoutingSlip[] RoutingSlips;
+    }
+
     /// <summary>The versions the update server holds for one application.</summary>
     public class UpdateFile
     {
@@ -60,6 +67,9 @@ namespace TranscriptionServer
         public StoredTemplate[] Templates;
         public Announcement[] Announcements;
         public UpdateFile[] Updates;
+        public ReportWorktype[] ReportWorktypes;
+        public OrderRoutingSlip[] OrderRoutingSlips;
+        public Intercept[] Intercepts;
 
         /// <summary>Dates as the client writes them (DateUtil.MakeOracleDateString).</summary>
         public const string DateFormat = "MM/dd/yyyy HH:mm:ss";
@@ -105,7 +115,8 @@ namespace TranscriptionServer
 
         void Index<T>(Type t, IEnumerable<T> items, Func<T, string> key)
         {
-            index[t] = items.ToDictionary(i => key(i), i => (object)i);
+            // An order id may repeat (the server's own key is its global id): the first such order is the one named.
+            index[t] = items.GroupBy(key).ToDictionary(g => g.Key, g => (object)g.First());
         }
 
         void Visit(object o, HashSet<object> seen)

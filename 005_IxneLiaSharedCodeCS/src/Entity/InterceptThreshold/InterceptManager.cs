@@ -144,7 +144,7 @@ namespace IxneLia.SharedCodeCS.Entity.InterceptThreshold
 		//----------------------------------------------------------------
 		public override void Initialize() 
 		{
-			Log.logEvent("Initializing BillingManager");
+			Log.logEvent("Initializing InterceptManager");
 
 			base.Initialize();
       

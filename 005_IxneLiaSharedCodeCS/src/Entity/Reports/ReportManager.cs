@@ -399,6 +399,25 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
 			handler.ReportManager = this;
 			return handler;
 		}
+
+		public AsynchRequestHandlerGetPatientReportsWithAllStatus GetPatientReportsWithAllStatus(Patient[] patients)
+		{
+			AsynchRequestHandlerGetPatientReportsWithAllStatus handler = new AsynchRequestHandlerGetPatientReportsWithAllStatus();
+			handler.TransWrapper = TransWrapper;
+			handler.patients = patients;
+			handler.UserRelationships = TransAccountManager.UserRelationships;
+			handler.UserId = Managers.UserId;
+			handler.ReportManager = this;
+			return handler;
+		}
+
+		public AsynchRequestHandlerGetRecentRefPhysiciansforPatient GetRecentRefPhysiciansforPatient(Patient patient)
+		{
+			AsynchRequestHandlerGetRecentRefPhysiciansforPatient handler = new AsynchRequestHandlerGetRecentRefPhysiciansforPatient();
+			handler.TransWrapper = TransWrapper;
+			handler.patient = patient;
+			return handler;
+		}
 		#endregion
 
 		#region orders

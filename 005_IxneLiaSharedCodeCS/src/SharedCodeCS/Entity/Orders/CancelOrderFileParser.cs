@@ -51,7 +51,7 @@ namespace SharedCodeCS.Entity.Orders
         /// A line with too few fields, no order id or a date of service that is no date is marked
         /// ParseError, with the reason in Error.
         /// </summary>
-        public static CancelOrderData ParseLine(string line)
+        private static CancelOrderData ParseLine(string line)
         {
             CancelOrderData orderData = new CancelOrderData();
             orderData.LineData = line;

@@ -1,9 +1,6 @@
 using System;
 using System.Collections.Generic;
-using IxneLia.SharedCode2;
 using IxneLia.SharedCodeCS.Entity;
-using IxneLia.SharedCodeCS.Util;
-using IxneLia.SharedCodeCS.WebService;
 
 namespace SharedCodeCS.Entity.Orders
 {
@@ -57,109 +54,74 @@ namespace SharedCodeCS.Entity.Orders
         }
 
         /// <summary>
-        /// Returns an unstarted handler that cancels, in transAccount, each order of the file.
+        /// Cancels, in transAccount, each order of the cancel-order file and sorts the outcomes into the
+        /// lists, which it empties first. A line that cannot be parsed, or whose order the server could not
+        /// process (the reason in ErrorInProcess), goes to the error list; no order found is Not Found;
+        /// each order found goes to the list of its responseStatus, an unknown one to the error list.
         /// </summary>
-        public AsynchRequestHandlerCancelOrders CancelOrders(string pathName, string transAccount)
-        {
-            AsynchRequestHandlerCancelOrders handler = new AsynchRequestHandlerCancelOrders();
-            handler.TransWrapper = TransWrapper;
-            handler.PathName = pathName;
-            handler.TransAccount = transAccount;
-            return handler;
-        }
-
-        internal static void ClearLists()
+        public void CancelOrders(string pathName, string transAccount)
         {
             listSuccessOrderData.Clear();
             listNotFoundOrderData.Clear();
             listDuplicateOrderData.Clear();
             listErrorOrderData.Clear();
             listOrderInUseOrderData.Clear();
-        }
-
-        /// <summary>
-        /// No order found is Not Found; several are Duplicate, one line each with its trans id;
-        /// one order goes by its responseStatus.
-        /// </summary>
-        internal static void SortOutcome(CancelOrderData orderData, OrderEx[] results)
-        {
-            if (results == null || results.Length == 0)
-            {
-                listNotFoundOrderData.Add(orderData);
-                return;
-            }
-            foreach (OrderEx result in results)
-            {
-                CancelOrderData outcome = new CancelOrderData();
-                outcome.LineData = orderData.LineData;
-                outcome.OrderId = orderData.OrderId;
-                outcome.MRN = orderData.MRN;
-                outcome.OrderDOS = orderData.OrderDOS;
-                outcome.PhysicianNameinFile = orderData.PhysicianNameinFile;
-                outcome.PatientNameinFile = orderData.PatientNameinFile;
-                outcome.RestOfFieldsinFile = orderData.RestOfFieldsinFile;
-                outcome.TransId = result.transId;
-                outcome.FirstName = result.physicianFirstName;
-                outcome.LastName = result.physicianLastName;
-
-                string status = results.Length > 1 ? StatusDuplicate : result.responseStatus;
-                if (status == StatusSuccess)
-                    listSuccessOrderData.Add(outcome);
-                else if (status == StatusDuplicate)
-                    listDuplicateOrderData.Add(outcome);
-                else if (status == StatusOrderInUse)
-                    listOrderInUseOrderData.Add(outcome);
-                else if (status == StatusNotFound)
-                    listNotFoundOrderData.Add(outcome);
-                else
-                {
-                    outcome.Error = status;
-                    listErrorOrderData.Add(outcome);
-                }
-            }
-        }
-    }
-
-    /// <summary>
-    /// Parses the file, sends each order to the server and sorts the outcomes into the
-    /// OrdersManager lists, which it empties first. A line that fails goes to the error list
-    /// with the reason in ErrorInProcess and the run goes on; a cancel ends it.
-    /// </summary>
-    public class AsynchRequestHandlerCancelOrders : AsynchRequestHandler
-    {
-        public string PathName;
-        public string TransAccount;
-
-        public override void DoCall()
-        {
-            OrdersManager.ClearLists();
-            foreach (CancelOrderData orderData in CancelOrderFileParser.Parse(PathName))
+            foreach (CancelOrderData orderData in CancelOrderFileParser.Parse(pathName))
             {
                 if (orderData.ParseError)
                 {
-                    OrdersManager.ListErrorOrderData.Add(orderData);
+                    listErrorOrderData.Add(orderData);
                     continue;
                 }
                 OrderEx order = new OrderEx();
                 order.id = orderData.OrderId;
-                order.transAccount = TransAccount;
+                order.transAccount = transAccount;
                 order.dateOfService = orderData.OrderDOS;
                 order.patient = new Patient();
                 order.patient.mrn = orderData.MRN;
-                order.patient.transAccount = TransAccount;
+                order.patient.transAccount = transAccount;
+                OrderEx[] results;
                 try
                 {
-                    OrdersManager.SortOutcome(orderData, TransWrapper.ProcessCancelOrder(order));
-                }
-                catch (RequestCancelledException)
-                {
-                    throw;
+                    results = TransWrapper.ProcessCancelOrder(order);
                 }
                 catch (Exception ex)
                 {
-                    Log.logEvent("Cancel order " + orderData.OrderId + " failed: " + ex.ToString());
                     orderData.ErrorInProcess = ex.Message;
-                    OrdersManager.ListErrorOrderData.Add(orderData);
+                    listErrorOrderData.Add(orderData);
+                    continue;
+                }
+                if (results == null || results.Length == 0)
+                {
+                    listNotFoundOrderData.Add(orderData);
+                    continue;
+                }
+                foreach (OrderEx result in results)
+                {
+                    CancelOrderData outcome = new CancelOrderData();
+                    outcome.LineData = orderData.LineData;
+                    outcome.OrderId = orderData.OrderId;
+                    outcome.MRN = orderData.MRN;
+                    outcome.OrderDOS = orderData.OrderDOS;
+                    outcome.PhysicianNameinFile = orderData.PhysicianNameinFile;
+                    outcome.PatientNameinFile = orderData.PatientNameinFile;
+                    outcome.RestOfFieldsinFile = orderData.RestOfFieldsinFile;
+                    outcome.TransId = result.transId;
+                    outcome.FirstName = result.physicianFirstName;
+                    outcome.LastName = result.physicianLastName;
+                    if (result.responseStatus == StatusSuccess)
+                        listSuccessOrderData.Add(outcome);
+                    else if (result.responseStatus == StatusNotFound)
+                        listNotFoundOrderData.Add(outcome);
+                    else if (result.responseStatus == StatusDuplicate)
+                        listDuplicateOrderData.Add(outcome);
+                    else if (result.responseStatus == StatusOrderInUse)
+                        listOrderInUseOrderData.Add(outcome);
+                    else
+                    {
+                        outcome.Error = result.responseStatus;
+                        listErrorOrderData.Add(outcome);
+                    }
                 }
             }
         }
