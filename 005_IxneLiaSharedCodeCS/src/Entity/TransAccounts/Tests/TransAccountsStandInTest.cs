@@ -3,6 +3,7 @@ using System.IO;
 using NUnit.Framework;
 using IxneLia.SharedCodeCS.Entity.Downloads;
 using IxneLia.SharedCodeCS.Util;
+using IxneLia.SharedCodeCS.WebService;
 using IxneLia.SharedCodeCS.WebService.Tests;
 
 namespace IxneLia.SharedCodeCS.Entity.TransAccounts.Tests
@@ -70,7 +71,7 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts.Tests
 		}
 
 		[Test]
-		public void AccountCreatedFoundAndAssociated()
+		public void AccountsPhysiciansAndReportWorktypes()
 		{
 			SignIn("vpmgr", "vg-Pass1");
 			TransAccountManager accounts = Managers.TransAccountManager;
@@ -93,6 +94,17 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts.Tests
 			routing.faxNumber = "5550100199";
 			routing.faxingEnabled = true;
 			accounts.CreateReferringAccountAssociation(create.Result, new AccountRouting[] { routing }).DoCall();
+			PhysicianSearchCriteria referringOnes = new PhysicianSearchCriteria();
+			referringOnes.physicianType = TransWrapper.PHYSICIAN_REFERRING;
+			referringOnes.id = create.Result.accountId.ToString();
+			Assert.AreEqual("5550100199", ((Physician)accounts.transWrapper.SearchPhysicians(referringOnes)[0]).faxNumber);
+
+			// The referring account is no dictating physician of bbmt.
+			TransAccount[] eastside = new TransAccount[] { accounts.GetTransAccount("bbmt").TransAccount };
+			AsynchRequestHandlerGetDictatingPhysicians dictating = accounts.GetDictatingPhysicians(eastside, false);
+			dictating.DoCall();
+			Assert.AreEqual(2, dictating.Result.Count);
+			Assert.AreEqual("OP", ((ReportWorktype)accounts.GetReportWorktypes(eastside)[0]).name);
 		}
 
 		[Test, ExpectedException(typeof(InvalidPermissionsException))]
