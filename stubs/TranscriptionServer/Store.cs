@@ -46,6 +46,22 @@ namespace TranscriptionServer
         [XmlElement("RoutingSlip")] public RoutingSlip[] RoutingSlips;
     }
 
+    /// <summary>A report's document as submitted (gzip, as 005's ZipUtil.compress sends it).</summary>
+    public class StoredReportFile
+    {
+        [XmlAttribute] public string transAccount;
+        [XmlAttribute] public string reportId;
+        public byte[] File;
+    }
+
+    /// <summary>The reason a report went to QA: the transcriptionist's request (QA type 1) or QA management's rejection (3).</summary>
+    public class QAReason
+    {
+        [XmlAttribute] public string transId;
+        [XmlAttribute] public int qaType;
+        public string Text;
+    }
+
     /// <summary>The versions the update server holds for one application.</summary>
     public class UpdateFile
     {
@@ -70,6 +86,9 @@ namespace TranscriptionServer
         public ReportWorktype[] ReportWorktypes;
         public OrderRoutingSlip[] OrderRoutingSlips;
         public Intercept[] Intercepts;
+        public List<StoredReportFile> ReportFiles = new List<StoredReportFile>();
+        public List<ScoreCard> ScoreCards = new List<ScoreCard>();
+        public List<QAReason> QAReasons = new List<QAReason>();
 
         /// <summary>Dates as the client writes them (DateUtil.MakeOracleDateString).</summary>
         public const string DateFormat = "MM/dd/yyyy HH:mm:ss";
