@@ -149,6 +149,9 @@ namespace TranscriptionServer
                 ctx.Response.StatusCode = 500;
             }
             if (service.NewSession) ctx.Response.AppendHeader("Set-Cookie", "JSESSIONID=" + service.SessionId + "; Path=/");
+            // One connection per call: under Mono a request sent on a kept-alive connection now and then got no
+            // answer, and the client waited out its whole timeout (15 minutes).
+            ctx.Response.KeepAlive = false;
             ctx.Response.ContentType = "text/xml; charset=utf-8";
             ctx.Response.ContentLength64 = output.Length;
             output.WriteTo(ctx.Response.OutputStream);
