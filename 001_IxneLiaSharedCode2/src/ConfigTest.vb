@@ -34,8 +34,8 @@ Imports NUnit.Framework
     <Test()> Public Sub ProxyFromProxyIni()
         Dim proxyIni As String = IO.Path.Combine(TempDir, "proxy.ini")
         Dim ini As New IniFile(proxyIni)
-        ini.setIniParameter("Proxy", "proxyHost", "proxy.example")
-        ini.setIniParameter("Proxy", "proxyPort", "3128")
+        Assert.IsTrue(ini.setIniParameter("Proxy", "proxyHost", "proxy.example"))
+        Assert.IsTrue(ini.setIniParameter("Proxy", "proxyPort", "3128"))
 
         Dim field As Reflection.FieldInfo = GetType(ProxyUtil).GetField("filename", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
         Dim usual As Object = field.GetValue(Nothing)

@@ -1,4 +1,5 @@
 using System;
+using System.IO;
 using NUnit.Framework;
 using IxneLia.SharedCode2;
 using IxneLia.SharedCodeCS.Entity.Downloads;
@@ -31,7 +32,9 @@ namespace IxneLia.SharedCodeCS.Entity.Announcements.Tests
 		[Test]
 		public void NewAnnouncementsAndLastUpdatedKept()
 		{
-			new IniFile(new AnnouncementManager().PersistenceFilename).setIniParameter("AnnouncementManager", "DateLastUpdated", new DateTime(2002, 3, 1).ToString());
+			string persistence = new AnnouncementManager().PersistenceFilename;
+			Directory.CreateDirectory(Path.GetDirectoryName(persistence));
+			Assert.IsTrue(new IniFile(persistence).setIniParameter("AnnouncementManager", "DateLastUpdated", new DateTime(2002, 3, 1).ToString()));
 			Start();
 			int raised = 0;
 			Managers.AnnouncementManager.NewAnnouncements += delegate { raised++; };
