@@ -9,9 +9,9 @@ using System.IO;
 namespace IxneLia.SharedCodeCS.Entity.Reports
 {
     /// <summary>
-    /// Runs on a looping thread: each pass deletes every ready report's local document after
-    /// checking that the file is unlocked and within the size limit, and counts failures per
-    /// report.
+    /// Runs on a looping thread: each pass uploads every ready report's local document after
+    /// checking that the file is unlocked and within the size limit, then deletes it, and counts
+    /// failures per report.
     /// </summary>
     public class ReportSubmitter : LoopingThread
     {
@@ -66,6 +66,7 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
             }
 
             this.Name = "Report Submitter";
+            base.Start();
         }
 
         /// <summary>
@@ -154,6 +155,18 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
 
                         // get a copy of the submission status
                         bool complete = (sr.SubmissionStatus == SuperReport.SubmissionStatuses.Complete);
+
+                        // Only the bare file name is sent with the report, not the local folder path.
+                        sr.ReportEx.origWordDocFileName = Path.GetFileName(sr.WordDocumentFilename);
+                        byte[] document = ZipUtil.compress(FileUtil.ReadFile(sr.WordDocumentFilename));
+                        if (complete)
+                        {
+                            transWrapper.submitReportComplete(sr.ReportEx, document);
+                        }
+                        else
+                        {
+                            transWrapper.submitReportInComplete(sr.ReportEx, document);
+                        }
 
                         // remove files
                         sr.SubmissionMessage = "Removing from PC";

@@ -1,6 +1,7 @@
 using System;
 using System.Collections;
 using System.IO;
+using System.Threading;
 using IxneLia.SharedCodeCS.Entity.Score;
 using IxneLia.SharedCodeCS.Entity.Voices;
 using NUnit.Framework;
@@ -119,6 +120,56 @@ namespace IxneLia.SharedCodeCS.Entity.Reports.Tests
 			Exception refused = Assert.Throws<Exception>(delegate { Run(submit); });
 			StringAssert.Contains("larger than maximum size of 175 KB", refused.Message);
 			Assert.AreEqual(1, big.SubmissionFailureCount);
+			Assert.IsTrue(Reports.LocalReports.Contains(big));
+		}
+
+		/// <summary>Waits up to ten seconds for the report submitter's passes (one a second) to get there.</summary>
+		static void WaitFor(Func<bool> done)
+		{
+			for (int i = 0; i < 100 && !done(); i++)
+			{
+				Thread.Sleep(100);
+			}
+		}
+
+		[Test]
+		public void Submitter_SendsFlaggedReports()
+		{
+			Start();
+			SuperVoice voice = Voice("6100003");
+			SuperReport complete = FromTemplate(voice, false), incomplete = FromTemplate(voice, false);
+			complete.ReportEx.tag = "submitter complete";
+			incomplete.ReportEx.tag = "submitter incomplete";
+			incomplete.SubmissionStatus = SuperReport.SubmissionStatuses.Incomplete;
+			Reports.LocalReports.FlagForSubmit(complete);
+			Reports.LocalReports.FlagForSubmit(incomplete);
+			byte[] document = File.ReadAllBytes(complete.WordDocumentFilename);
+
+			Reports.Start();
+			WaitFor(delegate { return Reports.LocalReports.Count == 0; });
+			Assert.AreEqual(0, Reports.LocalReports.Count);
+			Assert.IsFalse(File.Exists(complete.WordDocumentFilename) || File.Exists(incomplete.WordDocumentFilename));
+			Assert.IsFalse(voice.LocalSuperReports.Contains(complete) || voice.LocalSuperReports.Contains(incomplete));
+			Assert.AreEqual("Unsigned", Found("submitter complete").status);
+			Assert.AreEqual("Incomplete", Found("submitter incomplete").status);
+			AsynchRequestHandlerGetReportFile file = Reports.GetReportFile("rpmt", Convert.ToInt32(Found("submitter complete").id), 0);
+			file.DoCall();
+			Assert.AreEqual(document, file.Result);
+		}
+
+		[Test]
+		public void Submitter_OverTheSizeLimit_KeptAndCounted()
+		{
+			Start();
+			SuperReport big = FromTemplate(Voice("6100003"), false);
+			Reports.LocalReports.FlagForSubmit(big);
+			File.AppendAllText(big.WordDocumentFilename, new string(' ', 179200));
+
+			Reports.Start();
+			WaitFor(delegate { return big.SubmissionFailureCount > 0; });
+			Assert.Greater(big.SubmissionFailureCount, 0);
+			StringAssert.Contains("larger than maximum size of 175 KB", big.SubmissionMessage);
+			Assert.IsTrue(File.Exists(big.WordDocumentFilename));
 			Assert.IsTrue(Reports.LocalReports.Contains(big));
 		}
 	}
