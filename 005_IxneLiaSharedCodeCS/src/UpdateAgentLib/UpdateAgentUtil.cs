@@ -168,7 +168,7 @@ namespace IxneLia.SharedCodeCS.UpdateAgentLib
                 {
                     Console.WriteLine("UpdateAgent Path: " + UpdateAgentPath);
                     Process proc = new Process();
-                    ProcessStartInfo psi = new ProcessStartInfo(UpdateAgentPath, IxneLiaApplication.AppName);
+                    ProcessStartInfo psi = new ProcessStartInfo(UpdateAgentPath, IxneLiaApplication.AppName + passingArguments);
                     proc.StartInfo = psi;
                     proc.Start();
                     return true;

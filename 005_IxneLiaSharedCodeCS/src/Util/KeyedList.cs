@@ -162,8 +162,8 @@ namespace IxneLia.SharedCodeCS.Util
 			{
 				if( hashtable.Contains( key ) )
 				{
+					arraylist[IndexOf( key )] = value;
 					hashtable[key] = value;
-					hashtable[IndexOf( key )] = new DictionaryEntry( key,value );
 				}
 				else
 					Add( key, value );

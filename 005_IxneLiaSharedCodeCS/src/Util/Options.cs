@@ -15,9 +15,9 @@ namespace IxneLia.SharedCodeCS.Util
 		public enum COLOR { BLUE, RED, UNDEFINED };
 
 		/// <summary>
-		/// Starts as BLUE, so the config is read only after UNDEFINED has been assigned.
+		/// Starts as UNDEFINED, so the first read takes the config's value (BLUE when it has none).
 		/// </summary>
-		private static COLOR color = COLOR.BLUE;
+		private static COLOR color = COLOR.UNDEFINED;
 	
 		public static COLOR Color
 		{

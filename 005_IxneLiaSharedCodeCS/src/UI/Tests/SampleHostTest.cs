@@ -1,8 +1,11 @@
 using System;
 using System.Collections.Generic;
+using System.Diagnostics;
+using System.IO;
 using System.Linq;
 using System.Windows.Forms;
 using IxneLia.SharedCode2;
+using UpdateAgentUtil = IxneLia.SharedCodeCS.UpdateAgentLib.UpdateAgentUtil;
 using IxneLia.SharedCodeCS.Util;
 using IxneLia.SharedCodeCS.WebService.Tests;
 using NUnit.Framework;
@@ -26,10 +29,10 @@ namespace IxneLia.SharedCodeCS.UI.Tests
 		}
 
 		/// <summary>
-		/// Runs the host; a timer on this thread notes each window's caption once, answers No to
-		/// the update notice, closes the main window and any message box.
+		/// Runs the host; a timer on this thread notes each window's caption once, answers the
+		/// update notice with the button named (No unless told), closes the main window and any message box.
 		/// </summary>
-		List<string> Run(string version)
+		List<string> Run(string version, string answer = "cmdNo")
 		{
 			List<string> seen = new List<string>();
 			Timer timer = new Timer();
@@ -44,7 +47,7 @@ namespace IxneLia.SharedCodeCS.UI.Tests
 					if (f.Text == "Update Available")
 					{
 						seen.Add(f.Controls.Find("rtbMainText", true)[0].Text.Split('\n')[0]);
-						((Button)f.Controls.Find("cmdNo", true)[0]).PerformClick();
+						((Button)f.Controls.Find(answer, true)[0]).PerformClick();
 					}
 					else
 						f.Close();
@@ -82,6 +85,33 @@ namespace IxneLia.SharedCodeCS.UI.Tests
 			List<string> seen = Run("1.0.1");
 			Assert.AreEqual(new string[] { "ApplicationSplash:IxneLiaApplicationSample", "Form:Update Available",
 				"A new version of the IxneLiaApplicationSample software is available. ", "Form:IxneLiaApplicationSample" }, seen);
+		}
+
+		/// <summary>
+		/// Yes to the notice starts the Update Agent that UpdateAgent.xml names (a script of the
+		/// test's own, noting its arguments) with the application's name and the splash's argument.
+		/// </summary>
+		[Test, Timeout(60000)]
+		public void UpdateTakenStartsUpdateAgent()
+		{
+			string agent = Path.Combine(TempFolder, "UpdateAgent3.exe"), started = Path.Combine(TempFolder, "started.txt");
+			File.WriteAllText(agent, "#!/bin/sh\necho \"$@\" > \"" + started + "\"\n");
+			Process.Start("chmod", "+x \"" + agent + "\"").WaitForExit();
+			File.WriteAllText(Path.Combine(TempFolder, "UpdateAgent.xml"),
+				"<Packages><Package Name=\"UpdateAgent\" Version=\"3.0\" Path=\"" + TempFolder + "/\" /></Packages>");
+			string versionInfoPath = UpdateAgentUtil.VersionInfoPath;
+			UpdateAgentUtil.VersionInfoPath = TempFolder;
+			try
+			{
+				Run("1.0.1", "cmdYes");
+			}
+			finally
+			{
+				UpdateAgentUtil.VersionInfoPath = versionInfoPath;
+			}
+			for (int i = 0; i < 50 && !File.Exists(started); i++)
+				System.Threading.Thread.Sleep(100);
+			Assert.AreEqual("IxneLiaApplicationSample RegisterUpdateAgent", File.ReadAllText(started).Trim());
 		}
 
 		[Test, Timeout(60000)]

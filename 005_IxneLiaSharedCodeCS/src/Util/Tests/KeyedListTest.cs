@@ -180,6 +180,17 @@ namespace IxneLia.SharedCodeCS.Util.Tests {
         } // Add_Unsupported
 
 
+        [Test]
+        public void Item_SetExistingKey()
+        {
+            // key3 was added second, so its new value takes index 1 and no key is added.
+            keyedList["key3"] = "new";
+            Assert.AreEqual("new", keyedList["key3"]);
+            Assert.AreEqual("new", keyedList[1]);
+            Assert.AreEqual(3, keyedList.Keys.Count);
+        } // Item_SetExistingKey
+
+
 
 
         [Test]

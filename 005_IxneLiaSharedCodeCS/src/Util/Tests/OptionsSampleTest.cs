@@ -1,3 +1,4 @@
+using System;
 using System.IO;
 using IxneLia.SharedCode2;
 using IxneLia.SharedCodeCS.Util;
@@ -26,6 +27,31 @@ namespace IxneLia.SharedCodeCS.Util.Tests
 			{
 				Config.setFilename(configFile);
 			}
+		}
+
+		/// <summary>A program whose Config holds Color=RED reads RED, in a domain of its own as a program starts.</summary>
+		[Test]
+		public void ColorReadFromConfigAtStart()
+		{
+			string ini = Path.Combine(Path.GetTempPath(), "OptionsSampleStartTest.ini");
+			File.WriteAllText(ini, "[Options]\r\nColor=RED\r\n");
+			AppDomain program = AppDomain.CreateDomain("program", null, AppDomain.CurrentDomain.SetupInformation);
+			try
+			{
+				program.SetData("ini", ini);
+				program.DoCallBack(ReadColor);
+				Assert.AreEqual("RED", program.GetData("color"));
+			}
+			finally
+			{
+				AppDomain.Unload(program);
+			}
+		}
+
+		static void ReadColor()
+		{
+			Config.setFilename((string)AppDomain.CurrentDomain.GetData("ini"));
+			AppDomain.CurrentDomain.SetData("color", OptionsSample.Color.ToString());
 		}
 	}
 }

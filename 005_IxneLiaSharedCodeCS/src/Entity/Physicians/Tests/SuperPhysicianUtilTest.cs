@@ -44,6 +44,15 @@ namespace IxneLia.SharedCodeCS.Entity.Physicians.Tests
 			Assert.AreEqual(1,((SuperPhysician)list["4"]).transAccounts.Count);
 		}
 
+		[Test]
+		public void MergedPhysicianKeepsItsKeyAndPlace()
+		{
+			// Writing the merged physician back under its id adds no key and keeps it first.
+			KeyedList list = SuperPhysicianUtil.BuildDistinctList(physicians);
+			CollectionAssert.AreEquivalent(new string[] { "1", "2", "4" }, list.Keys);
+			Assert.AreSame(list["1"], list[0]);
+		}
+
 		//------------------------------------------------------------
 		// SETUP
 		//------------------------------------------------------------
