@@ -40,7 +40,10 @@ Public Class FormAbout
         lblFrameworkVersion.Text = "Framework: " & System.Environment.Version.ToString
         lblCopyright.Text = "Copyright " & Me.GetAssemblyAttributes.Copyright & " " & _
             Me.GetAssemblyAttributes.Company
+        ShowRegistration()
+    End Sub
 
+    Private Sub ShowRegistration()
         Try
             Me.txtRegistrationName.Text = TheClient.RegistrationName
             Me.txtRegistrationCompany.Text = TheClient.RegistrationCompany
@@ -63,6 +66,19 @@ Public Class FormAbout
 
     Private Sub cmdOK_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdOK.Click
         Me.Close()
+    End Sub
+
+    ''' <summary>
+    ''' The registration dialog keeps what it is given in the program's settings; on OK the name and
+    ''' company also go to the registry, which this box reads. Cancel changes nothing.
+    ''' </summary>
+    Private Sub cmdRegister_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles cmdRegister.Click
+        Dim registration As New IxneLia.SharedCode2.ProductRegistration.Form
+        If registration.ShowDialog() = Windows.Forms.DialogResult.OK Then
+            TheClient.RegistrationName = IxneLia.SharedCode2.ProductRegistration.RegistrationInfo.Name
+            TheClient.RegistrationCompany = IxneLia.SharedCode2.ProductRegistration.RegistrationInfo.Company
+            ShowRegistration()
+        End If
     End Sub
 
 #End Region

@@ -92,6 +92,15 @@ Public Class FormMain
     End Sub
 
 
+    Private Sub submenuShowLog_Click(sender As Object, e As EventArgs) Handles submenuShowLog.Click
+        ' Opens the log file with the system's viewer for it.
+        Try
+            Process.Start(Log.FilePath)
+        Catch ex As Exception
+            TheClient.displayError(ex.Message, ex, "An unexpected error has occurred while opening the log file.")
+        End Try
+    End Sub
+
     Private Sub submenuExit_Click(sender As Object, e As EventArgs) Handles submenuExit.Click
         CloseMainForm()
     End Sub
@@ -330,6 +339,7 @@ Public Class FormMain
             newHandlerNode = New HandlerVoiceTreeNode
             newHandlerNode.Text = Handlers.HandlerDescription(handler)
             newHandlerNode.ID = handler
+            newHandlerNode.Name = handler
             treeVoiceFiles.Nodes.Add(newHandlerNode)
 
             AddHandlerNode = newHandlerNode
@@ -536,8 +546,8 @@ Public Class FormMain
             Next
 
             Dim nodeOlympus As TreeNode
-            ' Nodes.Item looks up by node name. Only when such a root node exists is it populated
-            ' and fully expanded.
+            ' Nodes.Item looks up by node name, which AddHandlerNode sets to the handler ID. Only
+            ' when such a root node exists is it populated and fully expanded.
             nodeOlympus = treeVoiceFiles.Nodes.Item("Olympus4000")
             If nodeOlympus IsNot Nothing Then
                 treeVoiceFiles_AfterExpand(CType(nodeOlympus, VoiceTreeNode))

@@ -102,6 +102,7 @@ Imports IxneLia.SharedCode2
         Assert.IsTrue(WaitFor(Function() PhysicianNode("101") IsNot Nothing))
         Dim handlerNode As TreeNode = _window.treeVoiceFiles.Nodes(0)
         Assert.AreEqual("Olympus Professional", handlerNode.Text)
+        Assert.IsTrue(handlerNode.IsExpanded AndAlso handlerNode.Nodes(0).IsExpanded)
         Assert.AreEqual(File.GetCreationTime(Path.Combine(_folder, "AB0012.txt")).ToShortDateString, handlerNode.Nodes(0).Text)
         Assert.AreEqual("7", handlerNode.Nodes(0).Nodes(0).Text)
         Assert.AreEqual("101", handlerNode.Nodes(0).Nodes(1).Text)
@@ -161,6 +162,56 @@ Imports IxneLia.SharedCode2
             RegistryUtil.DeleteValue("SOFTWARE\IxneLia\Slingshot2\Registration", "Company", RegistryUtil.AccessType.LocalMachine)
         End Try
         Assert.AreEqual("Server: Not connected.|Dr. Ada Test|Test Clinic", shown)
+    End Sub
+
+    <Test()> Public Sub ShowLogFile_StartsTheLogFile_HereEndingInTheErrorDisplay()
+        Log.logEvent("ShowLogFile test")
+        Assert.IsTrue(File.Exists(Log.FilePath))
+        Dim shown As String = Nothing
+        OpenWindow("")
+        OnDialog(Sub(dialog)
+                     shown = dialog.GetType.Name
+                     For Each control As Control In dialog.Controls
+                         shown &= "|" & control.Text
+                     Next
+                     dialog.Close()
+                 End Sub)
+        _window.submenuShowLog.PerformClick()
+        StringAssert.StartsWith("FeedbackForm|An unexpected error has occurred while opening the log file.|Access denied|", shown)
+        StringAssert.Contains("System.Diagnostics.Process.Start", shown)
+    End Sub
+
+    <Test()> Public Sub AboutRegister_WritesNameAndCompanyToTheRegistry_AndShowsThem()
+        ' The registration dialog keeps its values in the settings: a file of the test's own.
+        Dim settingsFile As String = Config.GetFilename()
+        Config.setFilename(Path.Combine(_root, "Config.ini"))
+        Dim shown As String = Nothing
+        Try
+            OpenWindow("")
+            OnDialog(Sub(dialog)
+                         Dim about As FormAbout = CType(dialog, FormAbout)
+                         OnDialog(Sub(registration)
+                                      If Not TypeOf registration Is ProductRegistration.Form Then Return
+                                      registration.Controls("txtName").Text = "Ann Example"
+                                      registration.Controls("txtCompany").Text = "Example Co"
+                                      registration.AcceptButton.PerformClick()
+                                  End Sub)
+                         about.cmdRegister.PerformClick()
+                         shown = about.txtRegistrationName.Text & "|" & about.txtRegistrationCompany.Text & "|" & about.cmdRegister.Text
+                         about.cmdOK.PerformClick()
+                     End Sub)
+            _window.submenuAbout.PerformClick()
+            Assert.AreEqual("Ann Example|Example Co|&Edit...", shown)
+            Assert.AreEqual("Ann Example", RegistryUtil.GetValue("SOFTWARE\IxneLia\Slingshot2\Registration", "Name"))
+            Assert.AreEqual("Example Co", RegistryUtil.GetValue("SOFTWARE\IxneLia\Slingshot2\Registration", "Company"))
+        Finally
+            Config.setFilename(settingsFile)
+            ' Empties TheClient's cache, so later reads go to the registry again.
+            TheClient.RegistrationName = ""
+            TheClient.RegistrationCompany = ""
+            RegistryUtil.DeleteValue("SOFTWARE\IxneLia\Slingshot2\Registration", "Name", RegistryUtil.AccessType.LocalMachine)
+            RegistryUtil.DeleteValue("SOFTWARE\IxneLia\Slingshot2\Registration", "Company", RegistryUtil.AccessType.LocalMachine)
+        End Try
     End Sub
 
     <Test()> Public Sub Exit_ShowsTheClosingMessage_ClosesTheWindow_AndStopsTheCatalogReader()
