@@ -73,6 +73,12 @@ Imports NUnit.Framework
         Assert.IsTrue(wc.killWordWindowsThread.IsAlive)
     End Sub
 
+    <Test()> Public Sub SaveDocumentAs_RichText()
+        ' The stand-in has no RTF writer: it saves its own document form, which opens again.
+        wc.saveDocumentAs(NewReport("rich.doc"), "rich", _folder, 6, True)
+        Assert.AreEqual("(findings)", wc.getDocumentBookmarks(Path.Combine(_folder, "rich.rtf"))("BODY_BOOKMARK"))
+    End Sub
+
     <Test()> Public Sub SaveDocumentAs_InvalidFormat()
         Dim report As String = NewReport("invalid.doc")
         Dim ex As Exception = Assert.Throws(Of WordController2.WordCommunicationException)(Sub() wc.saveDocumentAs(report, "invalid", _folder, 9999))
@@ -113,6 +119,12 @@ Imports NUnit.Framework
         Dim names As String = wc.getDocumentMacroNames(NewReport("macros.doc"))
         StringAssert.Contains("Macro: Public Sub setDocumentStart()", names)
         StringAssert.Contains("Macro: Sub nextBookMark()", names)
+    End Sub
+
+    <Test()> Public Sub CallApplicationMacroFunction()
+        wc.installMacroFile(FileUtil.ScrubFileName(Path.Combine(_testData, "Macros.dot")))
+        ' The stand-in finds the Function but runs no VBA, so its value is Nothing.
+        Assert.IsNull(wc.callApplicationMacroFunction("getBookmarkCount"))
     End Sub
 
     <Test(), ExpectedException(GetType(Exception), ExpectedMessage:="Error running macro: noSuchMacro")> _

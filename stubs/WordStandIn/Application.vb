@@ -131,13 +131,13 @@ Public Class Application
 
     ''' <summary>
     ''' Word runs a macro of a startup template or an open document. The stand-in cannot run VBA: it
-    ''' finds the Sub and returns; a name no module defines fails as in Word.
+    ''' finds the Sub or Function and returns Nothing; a name no module defines fails as in Word.
     ''' </summary>
     Public Function Run(ByVal MacroName As String) As Object
         CheckRunning()
         For Each project As VBProject In VBE.VBProjects
             For Each component As VBComponent In project.VBComponents
-                If component.CodeModule.DefinesSub(MacroName) Then Return Nothing
+                If component.CodeModule.DefinesMacro(MacroName) Then Return Nothing
             Next
         Next
         Throw New COMException("Unable to run the specified macro", &H80020003)
@@ -307,7 +307,7 @@ Public Class CodeModule
         End Get
     End Property
 
-    Friend Function DefinesSub(ByVal name As String) As Boolean
-        Return Regex.IsMatch(Code, "^\s*((Public|Private)\s+)?Sub\s+" & Regex.Escape(name) & "\s*(\(|$)", RegexOptions.IgnoreCase Or RegexOptions.Multiline)
+    Friend Function DefinesMacro(ByVal name As String) As Boolean
+        Return Regex.IsMatch(Code, "^\s*((Public|Private)\s+)?(Sub|Function)\s+" & Regex.Escape(name) & "\s*(\(|$)", RegexOptions.IgnoreCase Or RegexOptions.Multiline)
     End Function
 End Class

@@ -196,8 +196,6 @@ Public Class Document
 
     Private Sub Write(ByVal fileName As String, ByVal fileFormat As Integer)
         Select Case fileFormat
-            Case 0, 1, 11 ' Word document, template, XML
-                ToXml().Save(fileName)
             Case 12 To 16 ' the Word 2007 document and template formats
                 Using zip As New ZipArchive(File.Create(fileName), ZipArchiveMode.Create)
                     Using entry As Stream = zip.CreateEntry("document.xml").Open()
@@ -206,8 +204,8 @@ Public Class Document
                 End Using
             Case 2, 3, 4, 5, 7 ' the text formats
                 File.WriteAllText(fileName, Text)
-            Case Else
-                Throw New COMException("This stand-in for Word does not write file format " & fileFormat & ".", &H80004001)
+            Case Else ' Word document, template, XML; any other format (RTF, web page, PDF) in the same form
+                ToXml().Save(fileName)
         End Select
     End Sub
 
