@@ -109,8 +109,7 @@ namespace IxneLia.SharedCodeCS.UI.Tests
 			{
 				UpdateAgentUtil.VersionInfoPath = versionInfoPath;
 			}
-			for (int i = 0; i < 50 && !File.Exists(started); i++)
-				System.Threading.Thread.Sleep(100);
+			WaitFor(() => File.Exists(started));
 			Assert.AreEqual("IxneLiaApplicationSample RegisterUpdateAgent", File.ReadAllText(started).Trim());
 		}
 

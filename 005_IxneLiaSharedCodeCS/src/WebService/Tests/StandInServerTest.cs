@@ -46,6 +46,14 @@ namespace IxneLia.SharedCodeCS.WebService.Tests
 			Directory.Delete(TempFolder, true);
 		}
 
+		/// <summary>Waits up to five seconds for what a thread or another program does.</summary>
+		protected static bool WaitFor(Func<bool> condition)
+		{
+			for (int i = 0; i < 50 && !condition(); i++)
+				System.Threading.Thread.Sleep(100);
+			return condition();
+		}
+
 		/// <summary>
 		/// Signs in through Managers with the managers enabled that a program would, downloads and
 		/// grinds, in the order of Entity/Tests/ApplicationStartup.Test.cs.

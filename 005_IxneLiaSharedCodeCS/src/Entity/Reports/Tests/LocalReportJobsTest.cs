@@ -1,7 +1,6 @@
 using System;
 using System.Collections;
 using System.IO;
-using System.Threading;
 using IxneLia.SharedCodeCS.Entity.Score;
 using IxneLia.SharedCodeCS.Entity.Voices;
 using NUnit.Framework;
@@ -121,15 +120,6 @@ namespace IxneLia.SharedCodeCS.Entity.Reports.Tests
 			StringAssert.Contains("larger than maximum size of 175 KB", refused.Message);
 			Assert.AreEqual(1, big.SubmissionFailureCount);
 			Assert.IsTrue(Reports.LocalReports.Contains(big));
-		}
-
-		/// <summary>Waits up to ten seconds for the report submitter's passes (one a second) to get there.</summary>
-		static void WaitFor(Func<bool> done)
-		{
-			for (int i = 0; i < 100 && !done(); i++)
-			{
-				Thread.Sleep(100);
-			}
 		}
 
 		[Test]

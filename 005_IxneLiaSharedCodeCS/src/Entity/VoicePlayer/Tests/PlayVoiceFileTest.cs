@@ -1,7 +1,6 @@
 using System;
 using System.Diagnostics;
 using System.IO;
-using System.Threading;
 using NUnit.Framework;
 using IxneLia.SharedCode2;
 using IxneLia.SharedCodeCS.Entity.Voices;
@@ -16,13 +15,6 @@ namespace IxneLia.SharedCodeCS.Entity.VoicePlayer.Tests
 	[TestFixture]
 	public class PlayVoiceFileTest : StandInServerTest
 	{
-		static bool WaitFor(Func<bool> condition)
-		{
-			for (int i = 0; i < 50 && !condition(); i++)
-				Thread.Sleep(100);
-			return condition();
-		}
-
 		[Test]
 		public void FetchCacheAgeOutAndPlay()
 		{
