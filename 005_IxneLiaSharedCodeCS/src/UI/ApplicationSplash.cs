@@ -256,6 +256,20 @@ namespace IxneLia.SharedCodeCS.UI
                 Close();
             }
         }
+
+        private delegate void ExitApplicationDel();
+        private void ExitApplication()
+        {
+            if(this.InvokeRequired)
+            {
+                ExitApplicationDel del = new ExitApplicationDel(ExitApplication);
+                this.Invoke(del);
+            }
+            else
+            {
+                Application.Exit();
+            }
+        }
 		#endregion
 		
         #region GETTERS & SETTERS
@@ -383,7 +397,7 @@ namespace IxneLia.SharedCodeCS.UI
                 // DialogResult or StartupException.
                 if (checkForOtherInstances())
                 {
-                    Application.Exit();
+                    ExitApplication();
                     return;
                 }
                 #endregion
@@ -392,7 +406,7 @@ namespace IxneLia.SharedCodeCS.UI
                 SetLabelText("Checking for conflicting applications...");
                 if (checkForConflictingApplications())
                 {
-                    Application.Exit();
+                    ExitApplication();
                     return;
                 }
                 #endregion
@@ -526,7 +540,7 @@ namespace IxneLia.SharedCodeCS.UI
                                 {
                                     // When the agent launches, this process exits so the agent can
                                     // replace its files.
-                                    Application.Exit();
+                                    ExitApplication();
                                     return;
                                 }
                                 else
@@ -551,7 +565,7 @@ namespace IxneLia.SharedCodeCS.UI
                     // exits; if not, startup continues without the templates.
                     if (IxneLia.SharedCodeCS.UpdateAgentLib.UpdateAgentUtil.LaunchUpdateAgent(strArguments))
                     {
-                        Application.Exit();
+                        ExitApplication();
                         return;
                     }
                     else

@@ -1,4 +1,5 @@
 using System;
+using System.Collections;
 using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
@@ -24,15 +25,18 @@ namespace IxneLia.SharedCodeCS.UI.Tests
 		internal class Sample : IxneLiaApplicationSample
 		{
 			public string Version;
+			public ArrayList Conflicting = new ArrayList();
 			public override string AppVersionImpl { get { return Version; } }
+			public override ArrayList GetConflictingApplications() { return Conflicting; }
 			public override string getAppName() { return "IxneLiaApplicationSample"; }
 		}
 
 		/// <summary>
 		/// Runs the host; a timer on this thread notes each window's caption once, answers the
-		/// update notice with the button named (No unless told), closes the main window and any message box.
+		/// update notice with the button named (No unless told), closes the main window and any message box
+		/// (on the thread that shows it, as a click would). The sample names the conflicting program given.
 		/// </summary>
-		List<string> Run(string version, string answer = "cmdNo")
+		List<string> Run(string version, string answer = "cmdNo", string conflicting = null)
 		{
 			List<string> seen = new List<string>();
 			Timer timer = new Timer();
@@ -49,6 +53,8 @@ namespace IxneLia.SharedCodeCS.UI.Tests
 						seen.Add(f.Controls.Find("rtbMainText", true)[0].Text.Split('\n')[0]);
 						((Button)f.Controls.Find(answer, true)[0]).PerformClick();
 					}
+					else if (f.InvokeRequired)
+						f.BeginInvoke(new MethodInvoker(f.Close));
 					else
 						f.Close();
 				}
@@ -57,6 +63,7 @@ namespace IxneLia.SharedCodeCS.UI.Tests
 			IxneLiaApplication.TestMode = false;
 			Sample app = new Sample();
 			app.Version = version;
+			if (conflicting != null) app.Conflicting.Add(conflicting);
 			try
 			{
 				IxneLiaApplication.InitializeApplication(app);
@@ -111,6 +118,26 @@ namespace IxneLia.SharedCodeCS.UI.Tests
 			}
 			WaitFor(() => File.Exists(started));
 			Assert.AreEqual("IxneLiaApplicationSample RegisterUpdateAgent", File.ReadAllText(started).Trim());
+		}
+
+		/// <summary>A program the sample names as conflicting is running: the splash says so and the host ends.</summary>
+		[Test, Timeout(60000)]
+		public void ConflictingProgramEndsStart()
+		{
+			string program = Path.Combine(TempFolder, "conflictsleep");
+			File.Copy("/bin/sleep", program);
+			Process.Start("chmod", "+x \"" + program + "\"").WaitForExit();
+			Process running = Process.Start(program, "60");
+			try
+			{
+				List<string> seen = Run("1.0.2", "cmdNo", "conflictsleep");
+				CollectionAssert.Contains(seen, "MessageBoxForm:Conflicting Application");
+				CollectionAssert.DoesNotContain(seen, "Form:IxneLiaApplicationSample");
+			}
+			finally
+			{
+				running.Kill();
+			}
 		}
 
 		[Test, Timeout(60000)]
