@@ -1,4 +1,5 @@
 using System;
+using System.Threading;
 using IxneLia.SharedCode2;
 using IxneLia.SharedCodeCS.Util;
 using IxneLia.SharedCodeCS.WebService;
@@ -37,7 +38,7 @@ namespace IxneLia.SharedCodeCS.Entity.Downloads
 			{
 				Managers.DownloadManager.ExecutingDownload.Cancel();
 				// Cancel only sets a flag; the download stops at its next IsCancelled check, so it
-				// may still be running when GrindingDoCall starts.
+				// is waited for below before GrindingDoCall starts.
 				cancelledDownload = true;
 			}
 
@@ -49,6 +50,12 @@ namespace IxneLia.SharedCodeCS.Entity.Downloads
 					// Stop(true) is called directly because the overridden Stop() does nothing
 					// when auto-download is disabled.
 					Managers.DownloadManager.AutoDownloader.Stop(true);
+				}
+
+				// Wait until the cancelled download has actually stopped
+				while (Managers.DownloadManager.IsDownloadExecuting)
+				{
+					Thread.Sleep(50);
 				}
 
 				// Perform the actual request

@@ -62,6 +62,20 @@ namespace IxneLia.SharedCodeCS.Entity.Downloads.Tests
 			first.DoCall();
 			Assert.IsNotNull(first.Result);
 			Assert.AreEqual(AsynchRequestHandler.Statuses.Failed, second.Status);
+
+			// A request that must not run alongside a download cancels it and waits for its end.
+			AsynchRequestHandlerDownload running = Managers.DownloadManager.DownloadAsynch(false, new VoiceWorktype[0]);
+			ManualResetEvent reported = new ManualResetEvent(false);
+			running.StatusChanged += delegate { reported.Set(); Thread.Sleep(300); };
+			running.Begin();
+			Assert.IsTrue(reported.WaitOne(5000));
+			GrindingARHTest.AsynchRequestHandlerWait request = new GrindingARHTest.AsynchRequestHandlerWait();
+			request.transWrapper = new TransWrapper();
+			request.DoCall();
+			Assert.IsTrue(request.CancelledDownload);
+			Assert.IsFalse(Managers.DownloadManager.IsDownloadExecuting);
+			running.WaitForRequestToComplete();
+			Assert.AreEqual(AsynchRequestHandler.Statuses.Cancelled, running.Status);
 		}
 
 		[Test]
