@@ -159,20 +159,21 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
                     // on this PC is kept.
                     if (Caller == "QAINBOX" || !System.IO.File.Exists(scorecardFileName + ".score"))
                     {
-                        // Each of these calls replaces SuperScoreCard, so the value left after the
-                        // last applicable call is the one that is stamped and saved.
+                        // An intercept report gets its intercept scorecard, any other its request
+                        // scorecard; a reject report's reject scorecard then replaces the latter.
                         if (SuperReport.ReportEx.QATypeIndicator == 2)
                         {
                         Log.logEvent(" Calling Intercept Scorecard ...");
                        SuperReport.SuperScoreCard = new Entity.Score.SuperScoreCard(transWrapper.getReportInterceptScorecard(Convert.ToInt32(SuperReport.ReportEx.globalTelsarixTransId)));
                         Log.logEvent(" Calling Intercept Scorecard Done!!!");
                         }
-
-                   
+                        else
+                        {
                     Log.logEvent(" Calling Request Scorecard ...");
 
                     SuperReport.SuperScoreCard = new Entity.Score.SuperScoreCard(transWrapper.getReportRequestScorecard(Convert.ToInt32(SuperReport.ReportEx.globalTelsarixTransId)));
                     Log.logEvent(" Calling Request Scorecard Done!!!");
+                        }
 
                     if (SuperReport.ReportEx.QATypeIndicator == 3)
                     {
@@ -250,8 +251,8 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
                                CompressionUtil.Decompress7Z(fileStream, tmpDecompressedFileName);
 
                                Log.logEvent(" Decompressed speech voicefile: " + tmpDecompressedFileName);
-                               File.Delete(tempDocFile);
                             }
+                            File.Delete(tempDocFile);
                         }
 
                         Log.logEvent(" writng  speech voicefile: " + tempDocFile + " Done !!!");

@@ -35,6 +35,7 @@ namespace IxneLia.SharedCodeCS.Entity.Reports.Tests
 			Assert.IsTrue(Reports.LocalReports.Contains(reviewed));
 			ScoreCard card = SuperScoreCard.Load(reviewed.WordDocumentFilename).ScoreCard;
 			Assert.AreEqual(6301, card.transID);
+			Assert.AreEqual(2, card.QAType, "an intercept gets its intercept score card");
 			Assert.AreEqual(Me.ToString(), card.QAEditor);
 		}
 
