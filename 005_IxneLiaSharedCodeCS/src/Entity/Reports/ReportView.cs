@@ -92,14 +92,14 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
         }
 
         /// <summary>
-        /// Reads sr.ReportEx without a null check, unlike GetReportbyQATypes below.
+        /// Skips reports with no sr.ReportEx, like GetReportbyQATypes below.
         /// </summary>
         public KeyedList GetQAReviewers()
         {
             KeyedList result = new KeyedList();
             foreach (SuperReport sr in this.Values)
             {
-				if (sr.ReportEx.currentQAReviewer != null && sr.ReportEx.currentQAReviewer.id != null)
+				if (sr.ReportEx != null && sr.ReportEx.currentQAReviewer != null && sr.ReportEx.currentQAReviewer.id != null)
 				{
 				    if (!result.Contains(sr.ReportEx.currentQAReviewer.id))
                         result.Add(sr.ReportEx.currentQAReviewer.id, new SuperQAReviewer(sr.ReportEx.currentQAReviewer));
