@@ -65,7 +65,7 @@ namespace IxneLia.SharedCodeCS.Entity.Score
                 // Adds "0" only once, so calling this again cannot raise a duplicate key error.
                 if (!mScorecardManger.ScoringDict.ContainsKey("0"))
                 {
-                    mScorecardManger.ScoringDict.Add("0", new SuperScoreCard(dumyAdvancescr));
+                    mScorecardManger.ScoringDict.Add("0", Advancessc);
                 }
                 mScorecardManger.Currentkey = "0";
             }
@@ -287,7 +287,6 @@ namespace IxneLia.SharedCodeCS.Entity.Score
 
         private void removeSuperRepor(string key)
         {
-            SuperReport sr = srDict[key];
             srDict.Remove(key);
         }
     }

@@ -33,6 +33,11 @@ namespace IxneLia.SharedCodeCS.Entity.Score.Tests
 			Assert.AreEqual(1, saved.ScoreCard.status);
 			Assert.AreEqual(2, saved.IsDirty);
 			Assert.AreEqual("5", saved.ScoreCard.transcriptionist);
+
+			// With no current card the advance scoring card "0" is current, and finishing saves it.
+			manager = ScoreCardManger.GetScoreCardManger();
+			manager.FinishCurrent();
+			Assert.AreEqual(1, SuperScoreCard.Load("0").ScoreCard.status);
 		}
 
 		[TearDown]
@@ -41,6 +46,7 @@ namespace IxneLia.SharedCodeCS.Entity.Score.Tests
 			string path = Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), @"IxneLia\LocalReports\" + name);
 			File.Delete(path + ".report");
 			File.Delete(path + ".score");
+			File.Delete(Path.Combine(Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData), @"IxneLia\LocalReports\0.score"));
 		}
 	}
 }
