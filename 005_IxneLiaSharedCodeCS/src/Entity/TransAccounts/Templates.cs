@@ -238,8 +238,10 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts
 							{
 								templateEventArgs.ConfirmReplace = true;
 								OnUpdate(templateEventArgs);
+								bool replaceConfirmed = templateEventArgs.ConfirmReplaceResponse;
+								templateEventArgs.ConfirmReplace = false;
 								// An existing file is overwritten only when the handler confirms.
-								if (templateEventArgs.ConfirmReplaceResponse)
+								if (replaceConfirmed)
 								{
 									templateEventArgs.ConfirmReplace = false;
 									Template tempFileInfo = TransWrapper.getTemplate(Templates.TransAccount.TransAccount.name, remoteTemplate.filename,true);
@@ -256,8 +258,8 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts
 						}	
 						finally
 						{
-							// This fires a second Update: ConfirmReplace is false after a
-							// replacement and still true if the user declined.
+							// This fires a second Update: ConfirmReplace is false here, whether
+							// the user confirmed or declined the replacement.
 							OnUpdate(templateEventArgs);											
 						}
 					}

@@ -55,6 +55,15 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts.Tests
 			refresh.Update += delegate(object sender, TemplateEventArgs e) { e.ConfirmReplaceResponse = e.ConfirmReplace; };
 			refresh.DoCall();
 			Assert.AreEqual(EastsideTemplate, File.ReadAllText(template));
+			// Declined, the replacement is asked for once and the file stays.
+			File.WriteAllText(template, "changed here");
+			eastside.Templates.ResetRemoteList();
+			refresh = (AsynchRequestHandlerGetTemplates)eastside.Templates.GetList();
+			int asked = 0;
+			refresh.Update += delegate(object sender, TemplateEventArgs e) { if (e.ConfirmReplace) asked++; };
+			refresh.DoCall();
+			Assert.AreEqual(1, asked);
+			Assert.AreEqual("changed here", File.ReadAllText(template));
 
 			// Saved under the Accounts folder at Destroy, loaded back at Start.
 			eastside.Templates.DefaultTemplateFilename = "Eastside.dot";
