@@ -939,7 +939,7 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts
 			
 			try
 			{
-				foreach (VoiceWorktype voiceWorktype in userRelationships.transcriptionManagerUR.voiceWorktypes)
+				foreach (VoiceWorktype voiceWorktype in userRelationships.traineeUR.voiceWorktypes)
 					newSuperUserRelationships.Trainee.voiceWorktypes.Add(voiceWorktype.id, 
 						new SuperVoiceWorktype(voiceWorktype));
 			}
