@@ -38,6 +38,7 @@ namespace IxneLia.SharedCodeCS.Entity.VoicePlayer.Tests
 				@"SOFTWARE\Microsoft\Windows\CurrentVersion\App Paths\StartStopV9.exe"
 				,"Path"
 			);
+			if (!String.IsNullOrEmpty(registryValue)) registryValue = Path.Combine(registryValue, "StartStopV9.exe");
 			Assert.AreEqual(
 				 registryValue
 				, expectedString 
