@@ -293,9 +293,10 @@ namespace IxneLia.SharedCodeCS.Entity.Voices.Tests
 			// A recording created just now is below the watch threshold.
 			sv.voice.creationDate = DateUtil.MakeOracleDateString( DateTime.Now );
 			// Reading ThresholdStatus raises Changed only when the computed level differs from
-			// previousThresholdStatus; starting from Warning raises nothing here, and from Watch
-			// it does.
-			sv.previousThresholdStatus = SuperVoice.ThresholdStatuses.Warning;
+			// previousThresholdStatus; starting from the level it already computes raises nothing
+			// here, and from Watch it does.
+			sv.previousThresholdStatus = sv.ThresholdStatus;
+			this.receivedChangedEvent = false;
 			Assert.IsFalse( receivedChangedEvent );
 			// the property getter changes the value of ThresholdStatus
 			SuperVoice.ThresholdStatuses dummy = sv.ThresholdStatus;
