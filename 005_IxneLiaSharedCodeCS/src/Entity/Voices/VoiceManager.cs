@@ -612,8 +612,8 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 		}
 
 		/// <summary>
-		/// The arguments shadow the fields of the same name, so the stored pool sort used by later
-		/// grinds stays unchanged.
+		/// The arguments shadow the fields of the same name; the stored pool sort used by later
+		/// grinds is updated to match them.
 		/// </summary>
 		public void SortPool(SortField poolSortField, SortDirection poolSortDirection) {
             Log.logEvent("SortPool started");
@@ -625,6 +625,8 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
                 VoiceViewBuilder builder = new VoiceViewBuilder();
                 builder.PoolView = PoolView;
                 builder.SortPool(poolSortField, poolSortDirection);
+                this.poolSortField = poolSortField;
+                this.poolSortDirection = poolSortDirection;
             }
             finally
             {

@@ -1,3 +1,4 @@
+using System.Collections;
 using NUnit.Framework;
 using IxneLia.SharedCodeCS.WebService.Tests;
 
@@ -65,6 +66,15 @@ namespace IxneLia.SharedCodeCS.Entity.Voices.Tests
 			voices.Select(Held("4200001")).DoCall();
 			voices.Complete(Of("4200001")).DoCall();
 			Assert.IsFalse(voices.AllView.Contains("4200001"));
+
+			// The pool keeps the user's sort through the next download and grind.
+			voices.SortPool(SortCriteria.SortFields.CreationDate, SortCriteria.SortDirections.Descending);
+			ArrayList sorted = voices.PoolView.GetArrayList();
+			Downloads.AsynchRequestHandlerDownload download = Managers.DownloadManager.DownloadAsynch(false,
+				voices.RevokedLastModified, voices.ModifiedLastModified, Managers.TransAccountManager.GetVoiceWorktypes());
+			download.DoCall();
+			Managers.Grind(download.Result);
+			CollectionAssert.AreEqual(sorted, voices.PoolView.GetArrayList());
 		}
 
 		[Test]
