@@ -367,13 +367,14 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 		/// <param name="target"></param>
 		public void DeltaView(VoiceView source, VoiceView target)
 		{
-			// If the lock is not taken within one second, the merge still runs without the lock;
-			// only the Exit in finally depends on lockTaken.
+			// If the lock is not taken within one second, this merge is skipped and the target
+			// keeps its current rows until the next merge.
 			bool lockTaken = System.Threading.Monitor.TryEnter(target.SyncRoot, TimeSpan.FromMilliseconds(1000)); // 1 second
 			if (!lockTaken)
 			{
 				// Could not acquire the lock on the target in 1 second.
 				Log.logEvent("Delta View:: could not acquire Lock in 1 sec.");
+				return;
 			}
 			try
 			{
