@@ -143,10 +143,16 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 			else 
 			{
 				// A rule with no worktype matches any worktype the user can transcribe; if the
-				// user has none, the list stays empty and no worktype check is made.
+				// user has none, the filter matches no worktype.
 				foreach (SuperVoiceWorktype worktype in voiceWorktypes.Values)
 				{
 					filter.WTFilter.Add(worktype.VoiceWorktype.id, worktype.VoiceWorktype.id);
+				}
+
+				if (filter.WTFilter.Count == 0)
+				{
+					// this causes the filter NOT to include any WT
+					filter.WTFilter.Add("", "");
 				}
 			}
 			
