@@ -500,7 +500,8 @@ namespace IxneLia.SharedCodeCS.UI
 
                         // Only the first file returned by GetFiles is checked; files come back in
                         // no guaranteed order.
-                        if (!(System.IO.File.Exists(System.IO.Path.Combine(IxneLiaApplication.WordStartupDir, sourceFileName))))
+                        if ((IxneLiaApplication.WordStartupDir == null) || 
+                            !(System.IO.File.Exists(System.IO.Path.Combine(IxneLiaApplication.WordStartupDir, sourceFileName))))
                         {
                             isCopyMacro = true;
                         }
