@@ -157,7 +157,8 @@ namespace IxneLia.SharedCodeCS.UpdateAgentLib
 		{
 			// Only requests the stop; the loop notices within about 500 ms, and its finally block
 			// sets Stopped.
-			state = UpdateAgentState.Stopping;
+			if (state == UpdateAgentState.Running)
+				state = UpdateAgentState.Stopping;
 		}
 
 		private void BeginCheckUpdates()
