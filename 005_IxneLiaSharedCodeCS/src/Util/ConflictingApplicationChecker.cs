@@ -23,7 +23,7 @@ namespace IxneLia.SharedCodeCS.Util {
     /// Holds executable names as strings. Callers fill it through ConflictingApplications before or
     /// while the loop runs.
     /// </summary>
-    internal ArrayList conflictingApplications = new ArrayList();
+    internal ArrayList conflictingApplications = ArrayList.Synchronized(new ArrayList());
     
     public ConflictingApplicationChecker() {
       Name = "ConflictingApplicationChecker";
@@ -47,7 +47,7 @@ namespace IxneLia.SharedCodeCS.Util {
     /// seen.
     /// </summary>
     public override bool DoLoop() {
-      foreach (string exe in conflictingApplications) {
+      foreach (string exe in conflictingApplications.ToArray()) {
         if(IxneLia.SharedCode2.WindowsUtil.isProcessRunning(exe)) {
           Log.logEvent("Found conflicting application: " + exe);
           // One event is raised for each running program found, so a single pass can raise
