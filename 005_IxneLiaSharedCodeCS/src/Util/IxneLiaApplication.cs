@@ -307,6 +307,7 @@ namespace IxneLia.SharedCodeCS.Util
 				{
 					doTestModeInitialization();
 					ixneLiaApplicationInstance.Initialize();
+					return;
 				}
 				else
 				{
