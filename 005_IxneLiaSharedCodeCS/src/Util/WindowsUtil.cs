@@ -32,13 +32,22 @@ namespace IxneLia.SharedCodeCS.Util
 			int counter = 0;
 			while( true )
 			{
-				// i is never recounted, so the waits cannot change the result. They only delay it.
+				// i is recounted after each wait, so instances that exit meanwhile are no longer counted.
 				if ( i > 1 )
 				{
 					if( counter == 6 )
 						return true;
 					counter ++;
 					System.Threading.Thread.Sleep( 10000 );
+					processes = Process.GetProcessesByName( processName );
+					i = 0;
+					foreach (Process p in processes )
+					{
+						if (p.SessionId == sessionId)
+						{
+							i++;
+						}
+					}
 				}
 				else
 					return false;
