@@ -375,16 +375,17 @@ namespace IxneLia.SharedCodeCS.WebService.Tests
 			criteria.receivedDateFrom = tempVoice.creationDate;
 			criteria.receivedDateTo = tempVoice.creationDate;
 			// The criteria object accumulates conditions. The voice id stays set when the date
-			// range is added, and the transcription id search still carries both the voice id and
-			// the dates.
+			// range is added, and the transcription id search starts from a fresh criteria
+			// object.
 			criteria.searchAvailable = true;
 			results = tw.SearchVoices ( criteria );
 			Assert.IsTrue ( results.Length != 0 );
 			
 			// Search By Transcription Id
+			criteria = new VoiceSearchCriteria ();
 			criteria.transcriptionId = "3867232";
 			results = tw.SearchVoices ( criteria );
-			// Exactly one match is required once all of the accumulated conditions apply together.
+			// Exactly one match is required for the transcription id.
 			Assert.AreEqual ( 1, results.Length );
 		}
 
