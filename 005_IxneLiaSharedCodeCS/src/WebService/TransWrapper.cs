@@ -568,9 +568,14 @@ namespace IxneLia.SharedCodeCS.WebService
                         // The event is raised before EndisNodeOnline. Handlers therefore run even
                         // when the node reports offline or End throws.
                         OnConnectionToServerEstablished(establishedArgs);
-                        // Returns the node's own answer. A false here is passed on; it does not
-                        // trigger failover.
-                        return mywebref.EndisNodeOnline(result);
+                        // Returns the node's own answer. A false while authentication is required
+                        // leads to re-authentication; it does not trigger failover.
+                        bool isOnline = mywebref.EndisNodeOnline(result);
+                        if (!isOnline && isAuthenticationRequired)
+                        {
+                            return reAuthenticate();
+                        }
+                        return isOnline;
                     }
                 }
                 catch (SoapException e)
