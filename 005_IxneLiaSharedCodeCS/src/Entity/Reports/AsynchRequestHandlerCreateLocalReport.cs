@@ -488,7 +488,7 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
 
                         if (FileUtil.GetFileSize(sr.WordDocumentFilename) >  MaxSubmitSizeBytes)
                         {
-                            throw new Exception("Document is larger than maximum size of " + Convert.ToString(1024*175/1024) + " KB");
+                            throw new Exception("Document is larger than maximum size of " + (MaxSubmitSizeBytes /1024) + " KB");
                         }
                         // The service receives the bare file name, for example "rep1.doc", not the
                         // local path.
@@ -614,7 +614,7 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
 
                     if (FileUtil.GetFileSize(sr.WordDocumentFilename) >  MaxSubmitSizeBytes )
                     {
-                        throw new Exception("Document is larger than maximum size of " + Convert.ToString(1024 * 175 / 1024) + " KB");
+                        throw new Exception("Document is larger than maximum size of " + (MaxSubmitSizeBytes /1024) + " KB");
                     }
                     sr.ReportEx.origWordDocFileName = Path.GetFileName(sr.WordDocumentFilename);
                     //Check for score card file existence
@@ -759,7 +759,7 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
                     }
                     if (FileUtil.GetFileSize(sr.WordDocumentFilename) > MaxSubmitSizeBytes)
                     {
-                        throw new Exception("Document is larger than maximum size of " + Convert.ToString(1024 * 175 / 1024) + " KB");
+                        throw new Exception("Document is larger than maximum size of " + (MaxSubmitSizeBytes /1024) + " KB");
                     }
                     sr.ReportEx.origWordDocFileName = Path.GetFileName(sr.WordDocumentFilename);
                     //Check for score card file existence
@@ -864,7 +864,7 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
                         }
                         if (FileUtil.GetFileSize(sr.WordDocumentFilename) > MaxSubmitSizeBytes)
                         {
-                            throw new Exception("Document is larger than maximum size of " + Convert.ToString(1024 * 175 / 1024) + " KB");
+                            throw new Exception("Document is larger than maximum size of " + (MaxSubmitSizeBytes /1024) + " KB");
                         }
 
                         // origWordDocFileName is not set here, so the service gets whatever value
