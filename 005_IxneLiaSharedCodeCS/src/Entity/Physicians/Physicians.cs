@@ -133,7 +133,7 @@ namespace IxneLia.SharedCodeCS.Entity.Physicians
 
           int srchCritMax
             = sta.Settings.GetSetting(
-            "DataSet.MaxResults.DictatingPhysicians", 0);
+            TransAccountSettings.DataSetMaxResultsDictatingPhysicians, 0);
           if (srchCritMax > dfMaxRows)
           {
             dfMaxRows = srchCritMax;

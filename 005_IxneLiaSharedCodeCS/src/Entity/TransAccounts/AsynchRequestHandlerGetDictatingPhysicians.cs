@@ -52,7 +52,7 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts
                 SuperTransAccount superTransAccount = Managers.TransAccountManager.GetTransAccount(transAccount.name);
 
                 // A missing or unparsable setting yields 0, which never beats the floor of 1000.
-                int newMaxRows = superTransAccount.Settings.GetSetting("DataSet.MaxResults.DictatingPhysicians", 0);
+                int newMaxRows = superTransAccount.Settings.GetSetting(TransAccountSettings.DataSetMaxResultsDictatingPhysicians, 0);
 
                 if (newMaxRows > maxRows)
                 {

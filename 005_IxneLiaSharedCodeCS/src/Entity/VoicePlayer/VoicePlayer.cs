@@ -151,7 +151,7 @@ namespace IxneLia.SharedCodeCS.Entity.VoicePlayer
                             var existingfiles = GetFiles(ncheaderrec, scribeexts, SearchOption.AllDirectories).ToArray();
 
                             // a limit of 0 means no limit
-                            int maxscribevoicefilecount = _superTransAccount.Settings.GetSetting("VoicePlayer.CurrentVoiceFileCount.Scribe", 0);
+                            int maxscribevoicefilecount = _superTransAccount.Settings.GetSetting(TransAccountSettings.VoicePlayerCurrentVoiceFileCountScribe, 0);
                             // With a limit of 20, a folder already holding 20 matching files
                             // refuses the new file, while 19 lets it through.
                             if ((maxscribevoicefilecount != 0) && (existingfiles.Length >= maxscribevoicefilecount))

@@ -189,7 +189,7 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 				// Only the list's count is checked, not its keys or values: any entry turns on the
 				// pool-visibility check. An account whose setting is 0 is excluded, and a missing
 				// setting counts as 1, which means visible.
-				if (Managers.TransAccountManager.GetTransAccount(sv.Voice.transAccount).Settings.GetSetting("NodeVisibility.Voice.Pool", 1) == 0)
+				if (Managers.TransAccountManager.GetTransAccount(sv.Voice.transAccount).Settings.GetSetting(TransAccounts.TransAccountSettings.NodeVisibilityVoicePool, 1) == 0)
 				{
 					return false;
 				}
