@@ -25,32 +25,31 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 		{
 			// Numeric fields are left-padded with zeros so text order matches number order, e.g.
 			// "42" sorts before "100".
-			int PAD_COUNT = this.PAD_COUNT;
 			switch(sortField)
 			{
 				case SortCriteria.SortFields.CreationDate:
-					keyX += sv1.VoiceId.PadLeft(PAD_COUNT, System.Convert.ToChar("0"));
-					keyY += sv2.VoiceId.PadLeft(PAD_COUNT, System.Convert.ToChar("0"));
+					keyX += sv1.VoiceId.PadLeft(PAD_COUNT, '0');
+					keyY += sv2.VoiceId.PadLeft(PAD_COUNT, '0');
 					break;
 				case SortCriteria.SortFields.DictatingName:
 					keyX += ((sv1.voice.dictatingPhysician.lastName + " " + sv1.voice.dictatingPhysician.firstName).PadRight(PAD_COUNT));
 					keyY += ((sv2.voice.dictatingPhysician.lastName + " " + sv2.voice.dictatingPhysician.firstName).PadRight(PAD_COUNT));
 					break;
 				case SortCriteria.SortFields.Duration:
-					keyX += (sv1.voice.duration.PadLeft(PAD_COUNT, System.Convert.ToChar("0")));
-					keyY += (sv2.voice.duration.PadLeft(PAD_COUNT, System.Convert.ToChar("0")));
+					keyX += (sv1.voice.duration.PadLeft(PAD_COUNT, '0'));
+					keyY += (sv2.voice.duration.PadLeft(PAD_COUNT, '0'));
 					break;
 				case SortCriteria.SortFields.PatientMrn:
-					keyX += (sv1.voice.mrn.PadLeft(PAD_COUNT, System.Convert.ToChar("0")));
-					keyY += (sv2.voice.mrn.PadLeft(PAD_COUNT, System.Convert.ToChar("0")));
+					keyX += (sv1.voice.mrn.PadLeft(PAD_COUNT, '0'));
+					keyY += (sv2.voice.mrn.PadLeft(PAD_COUNT, '0'));
 					break;
 				case SortCriteria.SortFields.Priority:
 					// Ascending priority flips "1" to "0" so High jobs sort first; descending pads
 					// the raw value.
 					if (SortDirection == SortCriteria.SortDirections.Descending)
 					{
-						keyX += (sv1.voice.priority.PadLeft(PAD_COUNT, System.Convert.ToChar("0")));
-						keyY += (sv2.voice.priority.PadLeft(PAD_COUNT, System.Convert.ToChar("0")));
+						keyX += (sv1.voice.priority.PadLeft(PAD_COUNT, '0'));
+						keyY += (sv2.voice.priority.PadLeft(PAD_COUNT, '0'));
 					}
 					else{
 						string x = sv1.voice.priority;
@@ -62,22 +61,22 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 					}
 					break;
 				case SortCriteria.SortFields.Rule:
-					keyX += (Convert.ToString(sv1.RuleIndex).PadLeft(PAD_COUNT, System.Convert.ToChar("0")));
-					keyY += (Convert.ToString(sv2.RuleIndex).PadLeft(PAD_COUNT, System.Convert.ToChar("0")));
+					keyX += (Convert.ToString(sv1.RuleIndex).PadLeft(PAD_COUNT, '0'));
+					keyY += (Convert.ToString(sv2.RuleIndex).PadLeft(PAD_COUNT, '0'));
 					break;
 				case SortCriteria.SortFields.Threshold:
 					// Relative age is formatted as a double, so fractions and the band offset
 					// become part of the padded text.
-					keyX += System.Convert.ToString(sv1.GetRelativeAge()).PadLeft(PAD_COUNT, System.Convert.ToChar("0"));
-					keyY += System.Convert.ToString(sv2.GetRelativeAge()).PadLeft(PAD_COUNT, System.Convert.ToChar("0"));
+					keyX += System.Convert.ToString(sv1.GetRelativeAge()).PadLeft(PAD_COUNT, '0');
+					keyY += System.Convert.ToString(sv2.GetRelativeAge()).PadLeft(PAD_COUNT, '0');
 					break;
 				case SortCriteria.SortFields.TransAccount:
 					keyX += (sv1.voice.transAccount.PadRight(PAD_COUNT));
 					keyY += (sv2.voice.transAccount.PadRight(PAD_COUNT));
 					break;
 				case SortCriteria.SortFields.WorktypeId:
-					keyX += (sv1.voice.worktype.id.PadLeft(PAD_COUNT, System.Convert.ToChar("0")));
-					keyY += (sv2.voice.worktype.id.PadLeft(PAD_COUNT, System.Convert.ToChar("0")));
+					keyX += (sv1.voice.worktype.id.PadLeft(PAD_COUNT, '0'));
+					keyY += (sv2.voice.worktype.id.PadLeft(PAD_COUNT, '0'));
 					break;
 				case SortCriteria.SortFields.None:
 					break;
