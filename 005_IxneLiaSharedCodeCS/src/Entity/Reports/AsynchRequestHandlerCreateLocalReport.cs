@@ -182,7 +182,7 @@ namespace IxneLia.SharedCodeCS.Entity.Reports
 
                     // Stamps the start of this scoring session, the current reviewer as editor and
                     // a valid-request flag before the scorecard is saved locally.
-                    SuperReport.SuperScoreCard.ScoreCard.currentScoringStartDate = System.Convert.ToDateTime(DateTime.Now).ToString("MM/dd/yyyy h:mm:ss tt");
+                    SuperReport.SuperScoreCard.ScoreCard.currentScoringStartDate = DateTime.Now.ToString("MM/dd/yyyy h:mm:ss tt");
                     SuperReport.SuperScoreCard.ScoreCard.QAEditor = SuperReport.ReportEx.currentQAReviewer.id;
                     SuperReport.SuperScoreCard.ScoreCard.validRequest = 1;
                     Entity.Score.SuperScoreCard.Save(SuperReport.superScoreCard, baseFileName);

@@ -264,7 +264,7 @@ namespace IxneLia.SharedCodeCS.Entity.Score
             SuperScoreCard curss = ssCurrent;
             curss.IsDirty = 2;
             curss.ScoreCard.status = 1;
-            curss.ScoreCard.QACurrentScoringDate = Convert.ToDateTime(System.DateTime.Now).ToString("MM/dd/yyyy h:mm:ss tt");
+            curss.ScoreCard.QACurrentScoringDate = System.DateTime.Now.ToString("MM/dd/yyyy h:mm:ss tt");
             SuperScoreCard.Save(curss);
 
             Remove(curss.KeyName);
