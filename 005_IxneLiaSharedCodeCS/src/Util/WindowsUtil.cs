@@ -19,35 +19,26 @@ namespace IxneLia.SharedCodeCS.Util
 			int sessionId = currentProcess.SessionId;
 			String currentModuleName = currentProcess.MainModule.ModuleName;
 			String processName = Path.GetFileNameWithoutExtension( currentModuleName );
-			Process[] processes = Process.GetProcessesByName( processName );
 
-			int i = 0;
-			foreach (Process p in processes )
-			{
-				if (p.SessionId == sessionId)
-				{
-					i++;
-				}
-			}
 			int counter = 0;
 			while( true )
 			{
-				// i is recounted after each wait, so instances that exit meanwhile are no longer counted.
+				// Counted again after each wait, so instances that exit meanwhile are no longer counted.
+				Process[] processes = Process.GetProcessesByName( processName );
+				int i = 0;
+				foreach (Process p in processes )
+				{
+					if (p.SessionId == sessionId)
+					{
+						i++;
+					}
+				}
 				if ( i > 1 )
 				{
 					if( counter == 6 )
 						return true;
 					counter ++;
 					System.Threading.Thread.Sleep( 10000 );
-					processes = Process.GetProcessesByName( processName );
-					i = 0;
-					foreach (Process p in processes )
-					{
-						if (p.SessionId == sessionId)
-						{
-							i++;
-						}
-					}
 				}
 				else
 					return false;
