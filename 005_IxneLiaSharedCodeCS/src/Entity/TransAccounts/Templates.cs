@@ -243,7 +243,6 @@ namespace IxneLia.SharedCodeCS.Entity.TransAccounts
 								// An existing file is overwritten only when the handler confirms.
 								if (replaceConfirmed)
 								{
-									templateEventArgs.ConfirmReplace = false;
 									Template tempFileInfo = TransWrapper.getTemplate(Templates.TransAccount.TransAccount.name, remoteTemplate.filename,true);
 									byte[] fileStream = tempFileInfo.bytes;
 									FileUtil.WriteFile(ref path,ref fileStream);
