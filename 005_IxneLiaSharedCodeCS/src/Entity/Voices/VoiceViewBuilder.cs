@@ -448,8 +448,7 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 			}
 			finally
 			{
-				if (lockTaken)
-					System.Threading.Monitor.Exit(target.SyncRoot);
+				System.Threading.Monitor.Exit(target.SyncRoot);
 			}
 		}
 
