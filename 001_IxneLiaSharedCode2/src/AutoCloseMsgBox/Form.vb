@@ -294,6 +294,14 @@ Partial Public Class Form
         Close()
     End Sub
 
+    Private Sub Form_FormClosed(ByVal sender As Object, ByVal e As System.Windows.Forms.FormClosedEventArgs) Handles MyBase.FormClosed
+        timerCloseForm.Stop()
+    End Sub
+
+    Private Sub Form_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        timerCloseForm.Dispose()
+    End Sub
+
     Public WriteOnly Property FormTitle() As String
         Set(ByVal value As String)
             Text = value
