@@ -171,6 +171,7 @@ Public Class DisplayError
             form.ShowDetailsBttn = e.showDetails
 
             form.ShowDialog()
+            form.Dispose()
 
         End If
 
