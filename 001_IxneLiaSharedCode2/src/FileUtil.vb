@@ -124,7 +124,7 @@ Public Class FileUtil
         Dim fs As FileStream = Nothing
 
         Try
-            fs = New FileStream(filename, FileMode.Open)
+            fs = New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.Read)
             hashArray = algorithm.ComputeHash(fs)
         Finally
             Try
@@ -265,6 +265,10 @@ Public Class FileUtil
             Return ""
         End If
 
+        If fileName.LastIndexOf(".") < 0 Then
+            Return fileName
+        End If
+
         Return fileName.Substring(0, fileName.LastIndexOf("."))
     End Function
 
@@ -284,7 +288,7 @@ Public Class FileUtil
         End If
 
         Dim dotIndex As Integer = filepath.LastIndexOf(".")
-        If dotIndex < 0 Then
+        If dotIndex < 0 OrElse dotIndex < filepath.LastIndexOfAny(New Char() {"\"c, "/"c}) Then
             Return ""
         End If
 
@@ -298,7 +302,11 @@ Public Class FileUtil
     Public Shared Function ScrubFileName(ByVal documentFileName As String) As String
         Dim value As String = documentFileName
         value = value.Replace("//", "\")
-        value = value.Replace("\\", "\")
+        If value.StartsWith("\\") Then
+            value = "\" & value.Substring(1).Replace("\\", "\")
+        Else
+            value = value.Replace("\\", "\")
+        End If
         value = value.Replace("/", "\")
 
         Return value
@@ -372,7 +380,7 @@ Public Class FileUtil
             Dim lastFolderInPath As String = folderpath.Substring(folderpath.LastIndexOf("\") + 1)
             Debug.WriteLine("lastFolderInPath = " & lastFolderInPath)
 
-            If lastFolderInPath.Length > maxlength Then
+            If lastFolderInPath.Length <= maxlength Then
                 Return "...\" & lastFolderInPath
             Else
                 Return "..." & folderpath.Substring(folderpath.Length - maxlength)
@@ -406,6 +414,9 @@ Public Class FileUtil
     Public Shared Function GetFileDate(ByVal Name As String) As Date
         Try
             Dim file As FileInfo = New FileInfo(Name)
+            If Not file.Exists Then
+                Return Now
+            End If
             Return file.CreationTime
         Catch ex As FileNotFoundException
             Return Now
@@ -423,7 +434,7 @@ Public Class FileUtil
             If Not Directory.Exists(folder) Then
                 Return files
             End If
-            Dim subfolders As String() = Directory.GetDirectories(folder)
+            Dim subfolders As String() = Directory.GetDirectories(folder, "*", SearchOption.AllDirectories)
             For Each subfolder As String In subfolders
                 Dim myfiles As String() = Directory.GetFiles(subfolder)
                 For Each fil As String In myfiles
@@ -490,14 +501,16 @@ Public Class FileUtil
             request.Proxy = webProxy
         End If
 
-        Dim response As WebResponse = request.GetResponse
-        Dim stream As Stream = response.GetResponseStream
+        Using response As WebResponse = request.GetResponse
+            Using stream As Stream = response.GetResponseStream
 
-        If response.Headers.Get("valid") Is Nothing Then
-            Throw New Exception("Unable to retrieve file: " & filename)
-        End If
+                If response.Headers.Get("valid") Is Nothing Then
+                    Throw New Exception("Unable to retrieve file: " & filename)
+                End If
 
-        Return StreamUtil.streamToByteArray(stream)
+                Return StreamUtil.streamToByteArray(stream)
+            End Using
+        End Using
     End Function
 
     '' added this function to set the access control for dowlnoading the and extracting files. 12/13/2012
