@@ -190,7 +190,7 @@ Public Class FileUtilTest
         Catch ex As Exception
             Assert.Fail("Cannot determine is file is locked: " + testFilename)
         Finally
-            fileStream.Close()
+            If fileStream IsNot Nothing Then fileStream.Close()
             Assert.IsFalse(FileUtil.IsLocked(testFilename))
         End Try
     End Sub
@@ -275,6 +275,7 @@ Public Class FileUtilTest
         areArraysTheSame = True
         If bytes1.Length <> bytes2.Length Then
             areArraysTheSame = False
+            Exit Function
         End If
         For i As Int32 = 0 To bytes1.Length - 1
             If bytes1(i) <> bytes2(i) Then
