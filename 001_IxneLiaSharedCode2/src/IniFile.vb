@@ -27,6 +27,7 @@ Public Class IniFile
                 setIniParameter(section, CStr(.Key), CStr(.Value))
             End With
         Next
+        Return ht
     End Function
 
     'Get a whole section of an ini file Eg: 
@@ -49,23 +50,25 @@ Public Class IniFile
         If nSize > 0 Then
             Dim sb As New StringBuilder()
 
-            For listPointer = 0 To (nSize - 1)
-                ' Each byte maps straight to the code point of the same value, so 0xE9 becomes
-                ' U+00E9 and multi-byte ANSI characters come apart.
-                If Not sList(listPointer) = 0 Then
-                    sb.Append(ChrW(sList(listPointer)))
+            ' The bytes are decoded with the system ANSI code page; nulls stay as separators.
+            Dim text As String = Encoding.Default.GetString(sList, 0, nSize)
+
+            For listPointer = 0 To (text.Length - 1)
+                If Not text(listPointer) = ChrW(0) Then
+                    sb.Append(text(listPointer))
                 Else
                     'split this key=value pair into separate things, then add to hash table
-                    If sb.Length > 0 Then
-                        ' An entry without "=" gives IndexOf -1, and then Substring throws
-                        ' ArgumentOutOfRangeException.
+                    If sb.Length > 0 AndAlso sb.ToString.IndexOf("=") < 0 Then
+                        ' An entry without "=" is skipped.
+                        sb = New StringBuilder
+                    ElseIf sb.Length > 0 Then
                         Dim key As String = sb.ToString.Substring(0, sb.ToString.IndexOf("="))
                         ' The split is at the first "=", so "a=b=c" yields key "a" and value
                         ' "b=c".
                         Dim value As String = sb.ToString.Substring(sb.ToString.IndexOf("=") + 1)
 
-                        ' Hashtable.Add throws ArgumentException on a duplicate key.
-                        ht.Add(key, value)
+                        ' For a duplicate key the first occurrence is kept.
+                        If Not ht.ContainsKey(key) Then ht.Add(key, value)
 
                         sb = New StringBuilder
                     End If
