@@ -2,8 +2,8 @@ Imports System
 Imports NUnit.Framework
 
 ''' <summary>
-''' testIni is Shared, so a filePath set by one test stays in effect for every test that runs after
-''' it in this fixture.
+''' testIni is Shared, so Setup points its filePath back at test.ini before every test in this
+''' fixture.
 ''' </summary>
 <TestFixture()> Public Class IniFileTest
     Inherits IxneLiaTest
@@ -19,6 +19,7 @@ Imports NUnit.Framework
     <SetUp()> Public Sub Setup()
         IO.File.Delete(filename)
         Assert.IsFalse(FileUtil.FileExists(filename))
+        testIni.filePath = filename
 
         myTempDir = TemporaryDirectory() & "\SharedCode2\IniFile\"
         testRoot = TestDataDirectory() & "\SharedCode2\IniFile\"
