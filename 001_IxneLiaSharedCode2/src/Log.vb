@@ -24,8 +24,7 @@ Public Class Log
 
 
     ''' <summary>
-    ''' The setFilename parameter shadows the shared field, so this keeps reporting the size at the
-    ''' default path after a switch.
+    ''' Reports the size of the file at the path last given to setFilename, or the default path.
     ''' </summary>
     Public Shared ReadOnly Property fileSize() As Integer
         Get
@@ -57,6 +56,7 @@ Public Class Log
     ''' switch is not carried over.
     ''' </summary>
     Public Shared Sub setFilename(ByVal filename As String)
+        Log.filename = filename
         currentLog = New LogFile(filename)
     End Sub
 

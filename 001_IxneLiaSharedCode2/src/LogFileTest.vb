@@ -15,6 +15,7 @@ Imports NUnit.Framework
         entry.LogLevel = LogFile.LogLevel.Essential
         entry.Flush(" done")
 
+        Assert.AreEqual(LogPath, Log.FilePath)
         Dim lines() As String = IO.File.ReadAllLines(LogPath)
         Assert.AreEqual(3, lines.Length)
         StringAssert.EndsWith("] - LOG MODE CHANCED TO ESSENTIAL", lines(0))
