@@ -122,6 +122,7 @@ Public Class LogFile
             ' will generate errors probably, but error are trapped in the log
             ' class themselves. This gives us a chance to try again later.
             ShowError("Unable to archive of the current log file. " + ex.Message + vbCrLf + "Log file was not cleaned.")
+            Exit Sub
         End Try
 
         ' Lop off the older entries and add them to the new empty log file
