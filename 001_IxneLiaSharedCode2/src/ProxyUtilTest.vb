@@ -6,7 +6,7 @@ Imports NUnit.Framework
 ''' </summary>
 <TestFixture()> Public Class ProxyUtilTest
 
-    Dim proxyConfigFilename As String = AppDomain.CurrentDomain.BaseDirectory() & "\\proxy.ini"
+    Dim proxyConfigFilename As String = Environment.GetFolderPath(Environment.SpecialFolder.CommonApplicationData) & Config.AppPathName & "\proxy.ini"
 
     <Test()> Public Sub ProxyFileDoesNotExist()
         Dim request As HttpWebRequest = WebRequest.Create("http://www.yahoo.com")
@@ -74,6 +74,7 @@ Imports NUnit.Framework
 
     <SetUp()> Public Sub setUp()
         SharedCode2.ProxyUtil.ResetProxy()
+        IO.Directory.CreateDirectory(IO.Path.GetDirectoryName(proxyConfigFilename))
 
         IO.File.Delete(proxyConfigFilename)
         Assert.IsFalse(IO.File.Exists(proxyConfigFilename))
