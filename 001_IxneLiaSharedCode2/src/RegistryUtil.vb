@@ -32,7 +32,11 @@ Public Class RegistryUtil
 
         If regKey Is Nothing Then Return False
 
-        regKey.DeleteValue(name)
+        Try
+            regKey.DeleteValue(name)
+        Finally
+            regKey.Close()
+        End Try
         Return True
     End Function
 
@@ -49,21 +53,25 @@ Public Class RegistryUtil
                 Case AccessType.LocalMachine
                     ' CreateSubKey creates any missing parent keys; the key is then reopened for
                     ' writing.
-                    Registry.LocalMachine.CreateSubKey(key)
+                    Registry.LocalMachine.CreateSubKey(key).Close()
                     regKey = Registry.LocalMachine.OpenSubKey(key, True)
                 Case AccessType.CurrentUser
-                    Registry.CurrentUser.CreateSubKey(key)
+                    Registry.CurrentUser.CreateSubKey(key).Close()
                     regKey = Registry.CurrentUser.OpenSubKey(key, True)
             End Select
         End If
 
         ' Integers are stored as DWORD; anything else is stored as its ToString text.
-        If value.GetType() Is GetType(Integer) Then
-            Dim myInt As Integer = Convert.ToInt32(value)
-            regKey.SetValue(name, myInt)
-        Else
-            regKey.SetValue(name, value.ToString())
-        End If
+        Try
+            If value.GetType() Is GetType(Integer) Then
+                Dim myInt As Integer = Convert.ToInt32(value)
+                regKey.SetValue(name, myInt)
+            Else
+                regKey.SetValue(name, value.ToString())
+            End If
+        Finally
+            regKey.Close()
+        End Try
     End Sub
 
     Public Shared Function GetValue(ByVal key As String, ByVal name As String) As String
@@ -75,7 +83,7 @@ Public Class RegistryUtil
         Dim regKey As RegistryKey = Nothing
         Select Case type
             Case AccessType.LocalMachine
-                regKey = Registry.LocalMachine.OpenSubKey(key, True)
+                regKey = Registry.LocalMachine.OpenSubKey(key, False)
             Case AccessType.CurrentUser
                 regKey = Registry.CurrentUser.OpenSubKey(key, True)
         End Select
@@ -83,13 +91,17 @@ Public Class RegistryUtil
         ' A missing key or value returns defaultValue passed through TextUtil.NothingToBlank.
         If regKey Is Nothing Then Return TextUtil.NothingToBlank(defaultValue)
 
-        ' The Object is converted to String on assignment, so a DWORD 5 comes back as "5".
-        Dim retValue As String = regKey.GetValue(name)
-        If retValue Is Nothing Then Return TextUtil.NothingToBlank(defaultValue)
-        ' An empty value returns defaultValue as is, so the two-argument overload can return
-        ' Nothing here.
-        If retValue.Length < 1 Then Return defaultValue
+        Try
+            ' The Object is converted to String on assignment, so a DWORD 5 comes back as "5".
+            Dim retValue As String = regKey.GetValue(name)
+            If retValue Is Nothing Then Return TextUtil.NothingToBlank(defaultValue)
+            ' An empty value returns defaultValue as is, so the two-argument overload can return
+            ' Nothing here.
+            If retValue.Length < 1 Then Return defaultValue
 
-        Return retValue
+            Return retValue
+        Finally
+            regKey.Close()
+        End Try
     End Function
 End Class
