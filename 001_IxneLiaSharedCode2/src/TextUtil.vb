@@ -53,7 +53,7 @@ Public Class TextUtil
 
             ' A tag runs from "<" to the first ">" outside a single- or double-quoted value,
             ' so href="a>b" does not end the tag early.
-            Dim myRegex As New System.Text.RegularExpressions.Regex("<(?:[^>'""]*|(['""]).*?\1)*>")
+            Dim myRegex As New System.Text.RegularExpressions.Regex("<(?:[^>'""]|(['""]).*?\1)*>")
             Dim result As String = myRegex.Replace(htmlText, "")
 
             myRegex = Nothing
@@ -74,9 +74,10 @@ Public Class TextUtil
     ''' Creating the Graphics also creates the label's handle if needed.
     ''' </summary>
     Public Shared Function GetTextSize(ByVal text As String, ByRef theLabel As System.Windows.Forms.Label) As SizeF
-        Dim g As Graphics = theLabel.CreateGraphics
-        Dim result As SizeF = g.MeasureString(text, theLabel.Font)
-        Return result
+        Using g As Graphics = theLabel.CreateGraphics
+            Dim result As SizeF = g.MeasureString(text, theLabel.Font)
+            Return result
+        End Using
     End Function
 
     ''' <summary>
