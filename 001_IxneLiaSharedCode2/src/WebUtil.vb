@@ -19,6 +19,7 @@ Public Class WebUtil
             str = New System.IO.StreamReader(resp.GetResponseStream, System.Text.Encoding.ASCII)
             Return str.ReadToEnd
         Catch ex As WebException
+            If ex.Response IsNot Nothing Then ex.Response.Close()
             Throw New WebException("Error getting page " & url & ": " & ex.Message, ex)
         Finally
             If Not str Is Nothing Then
@@ -33,7 +34,7 @@ Public Class WebUtil
     Public Shared Function ExtractServerFromURL(ByVal URL As String) As String
         Dim idx As Integer = URL.IndexOf("/")
         If idx > 0 Then
-            If URL.Substring(idx, 1) = "/" Then
+            If idx + 1 < URL.Length AndAlso URL.Substring(idx + 1, 1) = "/" Then
                 idx = URL.IndexOf("/", idx + 2)
                 If idx < 0 Then Return URL
             End If
@@ -65,6 +66,7 @@ Public Class WebUtil
             ' Returns Nothing when the response lacks the header.
             Return resp.Headers.Get(header)
         Catch ex As WebException
+            If ex.Response IsNot Nothing Then ex.Response.Close()
             Throw New WebException("Error getting header " & header & " from " & url & ":" & ex.Message, ex)
         Finally
             If Not resp Is Nothing Then
@@ -83,6 +85,7 @@ Public Class WebUtilTest
     <Test()> _
     Sub ExtractServerFromURL()
         Assert.AreEqual(WebUtil.ExtractServerFromURL("https://webservice1.provider.example/transcription-1.2/hello"), "https://webservice1.provider.example")
+        Assert.AreEqual("webservice1.provider.example", WebUtil.ExtractServerFromURL("webservice1.provider.example/transcription-1.2/hello"))
     End Sub
 
     <Test()> _
