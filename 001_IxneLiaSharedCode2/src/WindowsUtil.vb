@@ -27,28 +27,30 @@ Public Class WindowsUtil
    End Function
 
    Public Shared Sub startService(ByVal serviceName As String)
-      Dim serviceController As New ServiceController
-      serviceController.ServiceName = serviceName
+      Using serviceController As New ServiceController
+         serviceController.ServiceName = serviceName
 
-      ' Only a stopped service is started; any other state, including a pending one, is logged and
-      ' left alone. Start returns without waiting for the service to reach Running.
-      If serviceController.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
-         serviceController.Start()
-      Else
-         Log.logEvent("Cannot start " & serviceName & ", it is not stopped: " & serviceController.Status)
-      End If
+         ' Only a stopped service is started; any other state, including a pending one, is logged and
+         ' left alone. Start returns without waiting for the service to reach Running.
+         If serviceController.Status = ServiceProcess.ServiceControllerStatus.Stopped Then
+            serviceController.Start()
+         Else
+            Log.logEvent("Cannot start " & serviceName & ", it is not stopped: " & serviceController.Status)
+         End If
+      End Using
    End Sub
 
    Public Shared Sub stopService(ByVal serviceName As String)
-      Dim serviceController As New ServiceController
-      serviceController.ServiceName = serviceName
+      Using serviceController As New ServiceController
+         serviceController.ServiceName = serviceName
 
-      ' Only a running service is stopped; paused or pending states are logged instead.
-      If serviceController.Status = ServiceProcess.ServiceControllerStatus.Running Then
-         serviceController.Stop()
-      Else
-         Log.logEvent("Cannot stop " & serviceName & ", it is not running: " & serviceController.Status)
-      End If
+         ' Only a running service is stopped; paused or pending states are logged instead.
+         If serviceController.Status = ServiceProcess.ServiceControllerStatus.Running Then
+            serviceController.Stop()
+         Else
+            Log.logEvent("Cannot stop " & serviceName & ", it is not running: " & serviceController.Status)
+         End If
+      End Using
    End Sub
 
    ''' <summary>
@@ -119,15 +121,19 @@ Public Class WindowsUtil
    'This will find and kill by name all processes running under the name processName
    Public Shared Function killProcessByName(ByVal processName As String) As Boolean
       Dim wordProcess() As Process = Diagnostics.Process.GetProcessesByName(processName)
+      Dim allKilled As Boolean = True
 
       ' Each kill is tried on its own, so a failure on one process does not stop the rest.
       For I As Int16 = 0 To wordProcess.Length - 1
          Try
-            killProcess(wordProcess(I))
+            If Not killProcess(wordProcess(I)) Then allKilled = False
          Catch ex As Exception
             ''do nothing, this is intentional here
+            allKilled = False
          End Try
       Next
+
+      Return allKilled
 
    End Function
 

@@ -20,7 +20,7 @@ Imports NUnit.Framework
         Assert.IsTrue(WindowsUtil.killProcess(first))
         Assert.AreEqual(1, WindowsUtil.getNumberOfProcessesRunning(name))
 
-        WindowsUtil.killProcessByName(name)
+        Assert.IsTrue(WindowsUtil.killProcessByName(name))
         Assert.IsTrue(second.WaitForExit(5000))
         Assert.IsFalse(WindowsUtil.isProcessRunning(name))
     End Sub
