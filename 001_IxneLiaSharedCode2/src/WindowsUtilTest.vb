@@ -40,6 +40,8 @@ Public Class WindowsUtilTest
       Try
          printerNames = WindowsUtil.getPrinterNames()
          Assert.Fail("An exception should have been thrown")
+      Catch ex As AssertionException
+         Throw
       Catch ex As Exception
          ''expected
       Finally
@@ -100,6 +102,8 @@ Public Class WindowsUtilTest
       For I As Int16 = 0 To wordProcess.Length - 1
          Try
             Assert.IsTrue(killProcess(wordProcess(I)))
+         Catch ex As AssertionException
+            Throw
          Catch ex As Exception
             ''do nothing, this is intentional here
          End Try
