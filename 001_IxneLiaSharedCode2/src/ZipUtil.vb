@@ -9,18 +9,26 @@ Public Class ZipUtil
 
       ' Entries are read in archive order. An entry inside a folder needs that folder to exist
       ' under the destination already, since nothing here creates it.
-      Dim zipInputStream As ZipInputStream = New ZipInputStream(New FileStream(zipFilename, FileMode.Open))
-      Dim zipEntry As ZipEntry = zipInputStream.GetNextEntry()
-      Dim extractedFileStream As FileStream
+      Dim zipInputStream As ZipInputStream = New ZipInputStream(New FileStream(zipFilename, FileMode.Open, FileAccess.Read, FileShare.Read))
+      Dim extractedFileStream As FileStream = Nothing
 
-      While Not zipEntry Is Nothing
-         extractedFileStream = New FileStream(getExtractPath(destinationDirectory, zipEntry.Name), FileMode.Create)
-         StreamUtil.writeInToOut(zipInputStream, extractedFileStream)
-         extractedFileStream.Close()
-         zipEntry = zipInputStream.GetNextEntry()
-      End While
+      Try
+         Dim zipEntry As ZipEntry = zipInputStream.GetNextEntry()
 
-      zipInputStream.Close()
+         While Not zipEntry Is Nothing
+            If Not zipEntry.IsDirectory Then
+               extractedFileStream = New FileStream(getExtractPath(destinationDirectory, zipEntry.Name), FileMode.Create)
+               StreamUtil.writeInToOut(zipInputStream, extractedFileStream)
+               extractedFileStream.Close()
+            End If
+            zipEntry = zipInputStream.GetNextEntry()
+         End While
+      Finally
+         If extractedFileStream IsNot Nothing Then
+            extractedFileStream.Close()
+         End If
+         zipInputStream.Close()
+      End Try
 
    End Sub
 
@@ -52,32 +60,36 @@ Public Class ZipUtil
       Dim zipInputStream As ZipInputStream = New ZipInputStream(New FileStream(zipFilename, FileMode.Open))
       Dim memoryStream As New MemoryStream
       Dim zipOutputStream As New ZipOutputStream(memoryStream)
-      Dim zipEntry As ZipEntry = zipInputStream.GetNextEntry()
-      Dim newZipEntry As ZipEntry
-      Dim seedZipEntry As ZipEntry
 
-      While Not zipEntry Is Nothing
+      Try
+         Dim zipEntry As ZipEntry = zipInputStream.GetNextEntry()
+         Dim newZipEntry As ZipEntry
+         Dim seedZipEntry As ZipEntry
 
-         ' The name match is case-sensitive. If no entry matches, the archive is rewritten with
-         ' the same entries and nothing is added. Only the name is carried over from each original
-         ' entry.
-         If zipEntry.Name.Equals(entryName) Then
-            newZipEntry = New ZipEntry(entryName)
-            zipOutputStream.PutNextEntry(newZipEntry)
-            zipOutputStream.Write(entryBytes, 0, entryBytes.Length)
-         Else
-            seedZipEntry = New ZipEntry(zipEntry.Name)
-            zipOutputStream.PutNextEntry(seedZipEntry)
-            StreamUtil.writeInToOut(zipInputStream, zipOutputStream)
-         End If
-         zipEntry = zipInputStream.GetNextEntry()
-      End While
+         While Not zipEntry Is Nothing
 
-      ' Closing the output writes the archive directory before ToArray reads the bytes, and
-      ' ToArray still works on the closed MemoryStream. The input stream holds the file open, so
-      ' it is closed before the file is rewritten.
-      zipOutputStream.Close()
-      zipInputStream.Close()
+            ' The name match is case-sensitive. If no entry matches, the archive is rewritten with
+            ' the same entries and nothing is added. Only the name is carried over from each original
+            ' entry.
+            If zipEntry.Name.Equals(entryName) Then
+               newZipEntry = New ZipEntry(entryName)
+               zipOutputStream.PutNextEntry(newZipEntry)
+               zipOutputStream.Write(entryBytes, 0, entryBytes.Length)
+            Else
+               seedZipEntry = New ZipEntry(zipEntry.Name)
+               zipOutputStream.PutNextEntry(seedZipEntry)
+               StreamUtil.writeInToOut(zipInputStream, zipOutputStream)
+            End If
+            zipEntry = zipInputStream.GetNextEntry()
+         End While
+
+         ' Closing the output writes the archive directory before ToArray reads the bytes, and
+         ' ToArray still works on the closed MemoryStream. The input stream holds the file open, so
+         ' it is closed before the file is rewritten.
+         zipOutputStream.Close()
+      Finally
+         zipInputStream.Close()
+      End Try
 
       Dim outputByteArray As Byte() = memoryStream.ToArray()
       FileUtil.WriteFile(zipFilename, outputByteArray)
@@ -118,6 +130,7 @@ Public Class ZipUtil
       Dim zipEntry As ZipEntry = zipFile.GetEntry(entryName)
 
       If zipEntry Is Nothing Then
+         zipFile.Close()
          Return Nothing
       End If
 

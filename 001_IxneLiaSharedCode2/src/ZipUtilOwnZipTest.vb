@@ -36,6 +36,22 @@ Imports NUnit.Framework
         Assert.IsNull(ZipUtil.getZipEntry(FileUtil.ReadFile(zipFile), "4.txt"))
     End Sub
 
+    ''' <summary>
+    ''' A folder entry is passed over; the folder itself must already stand in the destination.
+    ''' </summary>
+    <Test()> Public Sub ExtractPassesOverFolderEntries()
+        Dim zipFile As String = IO.Path.Combine(TempDir, "folders.zip")
+        Using output As New ZipOutputStream(IO.File.Create(zipFile))
+            output.PutNextEntry(New ZipEntry("sub/"))
+            output.PutNextEntry(New ZipEntry("sub/1.txt"))
+            output.Write(New Byte() {49}, 0, 1)
+        End Using
+        Dim outDir As String = IO.Directory.CreateDirectory(IO.Path.Combine(TempDir, "out", "sub")).Parent.FullName
+
+        ZipUtil.extractZipFile(zipFile, outDir)
+        Assert.AreEqual("1", IO.File.ReadAllText(IO.Path.Combine(outDir, "sub", "1.txt")))
+    End Sub
+
     <Test(), ExpectedException(GetType(IO.IOException))> Public Sub ExtractRefusesEntryOutsideTheFolder()
         ZipUtil.extractZipFile(MakeZip("../outside.txt"), IO.Directory.CreateDirectory(IO.Path.Combine(TempDir, "out")).FullName)
     End Sub
