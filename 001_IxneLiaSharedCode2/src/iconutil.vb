@@ -131,8 +131,10 @@ Public Class iconutil
         Dim icon As Icon
         If large = True Then
             icon = Icon.FromHandle(phicon_large(0))
+            If phicon_small(0) <> IntPtr.Zero Then DestroyIcon(phicon_small(0))
         Else
             icon = Icon.FromHandle(phicon_small(0))
+            If phicon_large(0) <> IntPtr.Zero Then DestroyIcon(phicon_large(0))
         End If
 
         ' Only the array slots are cleared. The handle itself stays in use by the returned Icon.
@@ -148,5 +150,7 @@ Public Class iconutil
     '-------------------------------------------------------------------------
 
     Private Declare Auto Function ExtractIconEx Lib "shell32.dll" (ByVal lpszFile As String, ByVal niIconIndex As Integer, ByVal phIconLarge As IntPtr(), ByVal phIconSmall As IntPtr(), ByVal nIcons As Integer) As Integer
+
+    Private Declare Function DestroyIcon Lib "user32.dll" (ByVal hIcon As IntPtr) As Boolean
 
 End Class
