@@ -46,17 +46,17 @@ Public Class VoiceListViewItem
 			' the previous value, which starts as DateTime.MinValue.
 			Select Case _status
 				Case Enumerations2.VoiceStatus.Duplicate
-					' Only the Minutes and Seconds parts of the span are added, e.g. a span of
+					' The whole minutes and the Seconds part of the span are added, e.g. a span of
 					' 2 min 30 s set at 10:00:00 gives 10:02:30.
-					_expireFromList = Now.AddMinutes(TheClient2.RemoveDuplicateFromGridTS.Minutes)
+					_expireFromList = Now.AddMinutes(Math.Truncate(TheClient2.RemoveDuplicateFromGridTS.TotalMinutes))
 					_expireFromList = _expireFromList.AddSeconds(TheClient2.RemoveDuplicateFromGridTS.Seconds)
 
 				Case Enumerations2.VoiceStatus.ReadError
-					_expireFromList = Now.AddMinutes(TheClient2.RemoveReadErrorFromGridTS.Minutes)
+					_expireFromList = Now.AddMinutes(Math.Truncate(TheClient2.RemoveReadErrorFromGridTS.TotalMinutes))
 					_expireFromList = _expireFromList.AddSeconds(TheClient2.RemoveReadErrorFromGridTS.Seconds)
 
 				Case Enumerations2.VoiceStatus.Sent
-					_expireFromList = Now.AddMinutes(TheClient2.RemoveSentFromGridTS.Minutes)
+					_expireFromList = Now.AddMinutes(Math.Truncate(TheClient2.RemoveSentFromGridTS.TotalMinutes))
 					_expireFromList = _expireFromList.AddSeconds(TheClient2.RemoveSentFromGridTS.Seconds)
 			End Select
 		End Set
