@@ -6,8 +6,8 @@ Public Class FormCustomQuestionMsgBox
     Private _lastFocusOn As Control
     Private _relativeLocation As RelativeLocationType
     ''' <summary>
-    ''' Inside this class the name refers to this field, so the handlers set a Result here. It reads
-    ''' Yes, the first member, until a button or the timer sets it.
+    ''' Inside this class the name refers to this field, so the handlers set a Result here. Load
+    ''' sets it to the answer of the cancel button, until a button or the timer sets it.
     ''' </summary>
     Friend DialogResult As Result
     Private _dialogType As DiagType
@@ -128,7 +128,12 @@ Public Class FormCustomQuestionMsgBox
                 CenterToScreen()
         End Select
 
-        CancelButton = cmdNo
+        If _dialogType = DiagType.OkOnly OrElse _dialogType = DiagType.CancelOnly Then
+            DialogResult = Result.Ok
+        Else
+            CancelButton = cmdNo
+            DialogResult = Result.No
+        End If
 
         If EnableAutoClose Then
             ' The counter is reset here, so a start value set through AutoCloseStartAt after
@@ -259,6 +264,10 @@ Public Class FormCustomQuestionMsgBox
             DialogResult = Result.Ok
         End If
         Close()
+    End Sub
+
+    Private Sub FormCustomQuestionMsgBox_FormClosed(sender As Object, e As FormClosedEventArgs) Handles MyBase.FormClosed
+        timerCloseForm.Stop()
     End Sub
 
     ''' <summary>
