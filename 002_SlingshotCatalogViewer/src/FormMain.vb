@@ -388,8 +388,14 @@ Public Class FormMain
                     x = 0
                 End Try
                 For Each physNode As PhysicianVoiceTreeNode In dateNode.Nodes
+                    If physNode.ID = "all" Then
+                        newIndex = physNode.Index + 1
+                        Continue For
+                    End If
                     If IsNumeric(physNode.ID) Then
                         newnodeID = Convert.ToInt32(physNode.ID)
+                    Else
+                        newnodeID = 0
                     End If
                     If x = newnodeID Then
                         Return Nothing
