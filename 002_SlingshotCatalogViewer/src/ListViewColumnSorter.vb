@@ -71,10 +71,10 @@ Public Class ListViewColumnSorter
                     result = 0
                 Else
                     If lviCompareX.SubItems(mv_columnToSort).Text = "" Then
-                        result = ObjectCompare.Compare(0, Convert.ToInt64(lviCompareY.SubItems(mv_columnToSort).Text))
+                        result = ObjectCompare.Compare(0L, Convert.ToInt64(lviCompareY.SubItems(mv_columnToSort).Text))
                     Else
                         If lviCompareY.SubItems(mv_columnToSort).Text = "" Then
-                            result = ObjectCompare.Compare(Convert.ToInt64(lviCompareX.SubItems(mv_columnToSort).Text), 0)
+                            result = ObjectCompare.Compare(Convert.ToInt64(lviCompareX.SubItems(mv_columnToSort).Text), 0L)
                         Else
                             result = ObjectCompare.Compare(Convert.ToInt64(lviCompareX.SubItems(mv_columnToSort).Text), Convert.ToInt64(lviCompareY.SubItems(mv_columnToSort).Text))
                         End If
