@@ -16,6 +16,7 @@ Public Class PictureBoxEx
 		End Get
 		Set(ByVal Newmicon As Icon)
 			mIcon = Newmicon
+			Me.Invalidate()
 		End Set
 	End Property
 
