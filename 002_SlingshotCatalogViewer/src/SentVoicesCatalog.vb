@@ -233,35 +233,37 @@ Public Class SentVoicesCatalog
     ''' file.
     ''' </summary>
     Friend Function ShowCatalog() As Text.StringBuilder
-        Try
-            Dim buf As New Text.StringBuilder
-            Dim strHandler, strDate, strPhys, strFile As String
-            For Each strHandler In _hashtHandlers.Keys
-                buf.Append(strHandler)
-                buf.Append(vbCrLf)
-                Dim hashtDates As Hashtable = DirectCast(_hashtHandlers(strHandler), Hashtable)
-                For Each strDate In hashtDates.Keys
-                    buf.Append("  ")
-                    buf.Append(strDate)
+        SyncLock _writeLockObject
+            Try
+                Dim buf As New Text.StringBuilder
+                Dim strHandler, strDate, strPhys, strFile As String
+                For Each strHandler In _hashtHandlers.Keys
+                    buf.Append(strHandler)
                     buf.Append(vbCrLf)
-                    Dim hashtPhys As Hashtable = DirectCast(hashtDates(strDate), Hashtable)
-                    For Each strPhys In hashtPhys.Keys
-                        buf.Append("     ")
-                        buf.Append(strPhys)
+                    Dim hashtDates As Hashtable = DirectCast(_hashtHandlers(strHandler), Hashtable)
+                    For Each strDate In hashtDates.Keys
+                        buf.Append("  ")
+                        buf.Append(strDate)
                         buf.Append(vbCrLf)
-                        Dim aryFiles As ArrayList = DirectCast(hashtPhys(strPhys), ArrayList)
-                        For Each strFile In aryFiles
-                            buf.Append("           ")
-                            buf.Append(strFile)
+                        Dim hashtPhys As Hashtable = DirectCast(hashtDates(strDate), Hashtable)
+                        For Each strPhys In hashtPhys.Keys
+                            buf.Append("     ")
+                            buf.Append(strPhys)
                             buf.Append(vbCrLf)
+                            Dim aryFiles As ArrayList = DirectCast(hashtPhys(strPhys), ArrayList)
+                            For Each strFile In aryFiles
+                                buf.Append("           ")
+                                buf.Append(strFile)
+                                buf.Append(vbCrLf)
+                            Next
                         Next
                     Next
                 Next
-            Next
-            Return buf
-        Catch ex As Exception
-            Debug.WriteLine(ex.ToString)
-        End Try
+                Return buf
+            Catch ex As Exception
+                Debug.WriteLine(ex.ToString)
+            End Try
+        End SyncLock
     End Function
 
     ''' <summary>
@@ -316,54 +318,56 @@ Public Class SentVoicesCatalog
     Private Function AddFileToCatalog(ByVal file As String, ByVal handler As String, ByVal creationDate As DateTime, ByVal physID As String) As SentCatalogEventArgs.ActionType
 
         Dim type As SentCatalogEventArgs.ActionType
-        Try
-            Dim hashtDates As Hashtable
-            Dim aryFiles As ArrayList
-            Dim hashtPhys As Hashtable
-            'Is the handler in the catalog
-            If _hashtHandlers.ContainsKey(handler) Then
-                hashtDates = DirectCast(_hashtHandlers(handler), Hashtable)
+        SyncLock _writeLockObject
+            Try
+                Dim hashtDates As Hashtable
+                Dim aryFiles As ArrayList
+                Dim hashtPhys As Hashtable
+                'Is the handler in the catalog
+                If _hashtHandlers.ContainsKey(handler) Then
+                    hashtDates = DirectCast(_hashtHandlers(handler), Hashtable)
 
-                'If the handler is there, let's check if we have the date of creation 
-                hashtPhys = DirectCast(hashtDates(creationDate.ToShortDateString), Hashtable)
-                ' A new date is always created with its first physician and file, so no date
-                ' or physician entry is empty.
-                If hashtPhys Is Nothing Then
-                    'Physician folder is not there, let's add it with the file in it!
+                    'If the handler is there, let's check if we have the date of creation 
+                    hashtPhys = DirectCast(hashtDates(creationDate.ToShortDateString), Hashtable)
+                    ' A new date is always created with its first physician and file, so no date
+                    ' or physician entry is empty.
+                    If hashtPhys Is Nothing Then
+                        'Physician folder is not there, let's add it with the file in it!
+                        aryFiles = ArrayList.Synchronized(New ArrayList)
+                        aryFiles.Add(file)
+                        hashtPhys = Hashtable.Synchronized(New Hashtable)
+                        hashtPhys.Add(physID, aryFiles)
+                        hashtDates.Add(creationDate.ToShortDateString, hashtPhys)
+                        type = SentCatalogEventArgs.ActionType.DateAdded
+                    Else
+                        'If we already have the date folder, at least one file OR physician is there. Let's now check if we have
+                        'the physician folder. If we do then we just add the file. If we don't then we add the file
+                        aryFiles = DirectCast(hashtPhys(physID), ArrayList)
+                        If aryFiles Is Nothing Then
+                            aryFiles = ArrayList.Synchronized(New ArrayList)
+                            aryFiles.Add(file)
+                            hashtPhys.Add(physID, aryFiles)
+                            type = SentCatalogEventArgs.ActionType.PhysicianAdded
+                        Else
+                            aryFiles.Add(file)
+                            type = SentCatalogEventArgs.ActionType.FileAdded
+                        End If
+                    End If
+                Else
+                    'The handler is not there... let's create all the folders...
                     aryFiles = ArrayList.Synchronized(New ArrayList)
                     aryFiles.Add(file)
                     hashtPhys = Hashtable.Synchronized(New Hashtable)
                     hashtPhys.Add(physID, aryFiles)
+                    hashtDates = Hashtable.Synchronized(New Hashtable)
                     hashtDates.Add(creationDate.ToShortDateString, hashtPhys)
-                    type = SentCatalogEventArgs.ActionType.DateAdded
-                Else
-                    'If we already have the date folder, at least one file OR physician is there. Let's now check if we have
-                    'the physician folder. If we do then we just add the file. If we don't then we add the file
-                    aryFiles = DirectCast(hashtPhys(physID), ArrayList)
-                    If aryFiles Is Nothing Then
-                        aryFiles = ArrayList.Synchronized(New ArrayList)
-                        aryFiles.Add(file)
-                        hashtPhys.Add(physID, aryFiles)
-                        type = SentCatalogEventArgs.ActionType.PhysicianAdded
-                    Else
-                        aryFiles.Add(file)
-                        type = SentCatalogEventArgs.ActionType.FileAdded
-                    End If
+                    _hashtHandlers.Add(handler, hashtDates)
+                    type = SentCatalogEventArgs.ActionType.HandlerAdded
                 End If
-            Else
-                'The handler is not there... let's create all the folders...
-                aryFiles = ArrayList.Synchronized(New ArrayList)
-                aryFiles.Add(file)
-                hashtPhys = Hashtable.Synchronized(New Hashtable)
-                hashtPhys.Add(physID, aryFiles)
-                hashtDates = Hashtable.Synchronized(New Hashtable)
-                hashtDates.Add(creationDate.ToShortDateString, hashtPhys)
-                _hashtHandlers.Add(handler, hashtDates)
-                type = SentCatalogEventArgs.ActionType.HandlerAdded
-            End If
-        Catch ex As Exception
-            TheClient2.logVerbose("ERROR while Cataloging File:: " & ex.ToString)
-        End Try
+            Catch ex As Exception
+                TheClient2.logVerbose("ERROR while Cataloging File:: " & ex.ToString)
+            End Try
+        End SyncLock
         Return type
 
     End Function
@@ -371,6 +375,7 @@ Public Class SentVoicesCatalog
         ' A foreground thread, so the process stays alive until the loop exits.
         _readFilesThread = New Threading.Thread(AddressOf ReadFiles)
         _readFilesThread.Name = "CatalogReadFiles"
+        threadcount += 1
         _readFilesThread.Start()
     End Sub
     ''' <summary>
@@ -387,7 +392,7 @@ Public Class SentVoicesCatalog
                 Dim hashtPhys As Hashtable = DirectCast(hashtDates(filedate), Hashtable)
                 'then we retreive all files sent for the same physid as the provided file
                 'OR, we just need to get all the files from the physician of the provided file!
-                If physid IsNot Nothing Then
+                If physid IsNot Nothing AndAlso hashtPhys IsNot Nothing Then
                     If physid = "-1" Then
                         'OR, we just need to get all the files from the physician of the provided file!
                         aryFiles = New ArrayList
@@ -464,6 +469,8 @@ Public Class SentVoicesCatalog
             sender = Threading.Thread.CurrentThread
             Dim sc_args As New SentCatalogEventArgs(actionType, handlerID, creationDate.ToShortDateString, physicianID, file)
             RaiseEvent CatalogFileWasRead(sender, sc_args)
+        Catch ex As Threading.ThreadInterruptedException
+            Throw
         Catch ex As Exception
             TheClient2.logEssential("ERROR while reading Catalog file " & [file] & ":: " & ex.ToString)
         Finally
@@ -479,7 +486,6 @@ Public Class SentVoicesCatalog
     ''' </summary>
     Private Sub ReadFiles()
         Try
-            threadcount += 1
             TheClient2.logVerbose("*** Begin Catalog ReadFiles ***")
             Do
                 ' The sleep is where Stop's interrupt is taken; it also delays the first scan
