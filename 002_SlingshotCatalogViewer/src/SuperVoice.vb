@@ -156,7 +156,8 @@ Public Class SuperVoice
         Me.duration = ""
         Me.error = ""
         Me.extSystem = ""
-        Me.filename = FileUtil.GetFilePath(filePath)
+        Me._filepath = If(filePath, "")
+        Me.filename = Path.GetFileName(Me._filepath)
         Me.FileSize = 0
         Me.filetype = ""
         Me.installId = ""
