@@ -376,11 +376,11 @@ Public Class TheClient
                     _catalogFolder = localUserDirectory & "\catalog"
                 End If
             End If
-            _catalogFolder = "C:\Temp\catalog\1"
             Return _catalogFolder
         End Get
         Set(ByVal value As String)
             _catalogFolder = value
+            programIniFile.setIniParameter("Catalog", "catalogFolder", value)
         End Set
     End Property
 
@@ -617,8 +617,8 @@ Public Class TheClient
     Private Shared _removeReadErrorFromGridTSRead As Boolean = False
     Private Shared _removeReadErrorFromGridTS As TimeSpan
     ''' <summary>
-    ''' Stored in the ini as "minutes;seconds". Only the Minutes and Seconds components are written,
-    ''' so a span of an hour or more does not come back the same: 1:02:05 is saved as "2;5". A
+    ''' Stored in the ini as "minutes;seconds", with the whole span counted in minutes, so 1:02:05
+    ''' is saved as "62;5". A
     ''' missing key, a non-numeric part or fewer than two parts gives the default, and parts after
     ''' the second are ignored.
     ''' </summary>
@@ -646,7 +646,7 @@ Public Class TheClient
         End Get
         Set(ByVal value As TimeSpan)
             _removeReadErrorFromGridTS = value
-            programIniFile.setIniParameter("Options", "removeReadErrorFromGridTS", [value].Minutes & ";" & [value].Seconds)
+            programIniFile.setIniParameter("Options", "removeReadErrorFromGridTS", CInt(Math.Truncate([value].TotalMinutes)) & ";" & [value].Seconds)
             ' Marks the value as loaded, so a later get returns it instead of reading the ini
             ' again.
             _removeReadErrorFromGridTSRead = True
@@ -682,7 +682,7 @@ Public Class TheClient
         End Get
         Set(ByVal value As TimeSpan)
             _removeSentFromGridTS = value
-            programIniFile.setIniParameter("Options", "removeSentFromGridTS", [value].Minutes & ";" & [value].Seconds)
+            programIniFile.setIniParameter("Options", "removeSentFromGridTS", CInt(Math.Truncate([value].TotalMinutes)) & ";" & [value].Seconds)
             _removeSentFromGridTSRead = True
         End Set
     End Property
@@ -716,7 +716,7 @@ Public Class TheClient
         End Get
         Set(ByVal value As TimeSpan)
             _removeDuplicateFromGridTS = value
-            programIniFile.setIniParameter("Options", "removeDuplicateFromGridTS", [value].Minutes & ";" & [value].Seconds)
+            programIniFile.setIniParameter("Options", "removeDuplicateFromGridTS", CInt(Math.Truncate([value].TotalMinutes)) & ";" & [value].Seconds)
             _removeDuplicateFromGridTSRead = True
         End Set
     End Property
@@ -802,10 +802,10 @@ Public Class TheClient
     Public Shared Sub displayWebError(ByVal we As Net.WebException, ByVal heading As String)
         Dim message As String
         Dim status As Net.WebExceptionStatus = we.Status
-        Dim innerException As Net.WebException = CType(we.InnerException, Net.WebException)
+        Dim innerException As Net.WebException = TryCast(we.InnerException, Net.WebException)
         While Not innerException Is Nothing
             status = innerException.Status
-            innerException = CType(innerException.InnerException, Net.WebException)
+            innerException = TryCast(innerException.InnerException, Net.WebException)
         End While
 
         Select Case status
@@ -906,6 +906,7 @@ Public Class TheClient
                         frmErr.ErrorDetails = errText
                         frmErr.ShowDetailsBttn = True
                         frmErr.ShowDialog()
+                        frmErr.Dispose()
                     Catch ex As Exception
                         displayErrorInMsgBox(message, MessageBoxIcon.Exclamation, "Post Error: " & heading)
                     End Try
@@ -964,6 +965,7 @@ Public Class TheClient
             Case FormCustomQuestionMsgBox.Result.OkAndFutureIgnore
                 args.showFutureNotifications = False
         End Select
+        msg.Dispose()
 
     End Sub
 
