@@ -722,9 +722,9 @@ Public Class TheClient2
         End Get
         Set(ByVal value As TimeSpan)
             _removeReadErrorFromGridTS = value
-            ' Only the Minutes and Seconds parts are written, so the value round-trips only when
-            ' it is under one hour; 1 h 5 min is stored as "5;0".
-            programIniFile.setIniParameter("Options", "removeReadErrorFromGridTS", value.Minutes & ";" & value.Seconds)
+            ' The total whole minutes and the Seconds part are written, so hours are kept as
+            ' minutes; 1 h 5 min is stored as "65;0".
+            programIniFile.setIniParameter("Options", "removeReadErrorFromGridTS", CInt(Math.Truncate(value.TotalMinutes)) & ";" & value.Seconds)
             _removeReadErrorFromGridTSRead = True
         End Set
     End Property
@@ -760,7 +760,7 @@ Public Class TheClient2
         End Get
         Set(ByVal value As TimeSpan)
             _removeSentFromGridTS = value
-            programIniFile.setIniParameter("Options", "removeSentFromGridTS", value.Minutes & ";" & value.Seconds)
+            programIniFile.setIniParameter("Options", "removeSentFromGridTS", CInt(Math.Truncate(value.TotalMinutes)) & ";" & value.Seconds)
             _removeSentFromGridTSRead = True
         End Set
     End Property
@@ -796,7 +796,7 @@ Public Class TheClient2
         End Get
         Set(ByVal value As TimeSpan)
             _removeDuplicateFromGridTS = value
-            programIniFile.setIniParameter("Options", "removeDuplicateFromGridTS", value.Minutes & ";" & value.Seconds)
+            programIniFile.setIniParameter("Options", "removeDuplicateFromGridTS", CInt(Math.Truncate(value.TotalMinutes)) & ";" & value.Seconds)
             _removeDuplicateFromGridTSRead = True
         End Set
     End Property
@@ -940,6 +940,7 @@ Public Class TheClient2
         ' The log records the outer exception's message, its status name, the status's numeric
         ' code in parentheses, and the stack trace.
         Log.logEvent("WEB EXCEPTION ERROR :: " & we.Message & vbNewLine & "Status: " & we.Status.ToString & "(" & CInt(we.Status) & ")" & vbNewLine & we.StackTrace(), LogFile.LogLevel.LOG_ESSENTIAL)
+        MsgBox(msgTemp, MsgBoxStyle.Exclamation, heading)
     End Sub
 
     Public Shared Sub SentAlertEmail(ByVal subject As String, ByVal message As String)
