@@ -24,6 +24,9 @@ Public Class Util
         ByVal phiconSmall As IntPtr(), _
         ByVal nIcons As Integer) As Integer
 
+    Private Declare Function DestroyIcon Lib "user32" ( _
+        ByVal hIcon As IntPtr) As Boolean
+
     Private Declare Function FindWindow Lib "user32" Alias "FindWindowA" ( _
         ByVal lpClassName As String, _
         ByVal lpWindowName As String) As Long
@@ -65,12 +68,13 @@ Public Class Util
         ' larger arrays.
         ExtractIconEx(executable, index, hLargeIcons, hSmallIcons, 1)
         If Large Then
-            retIcon = Icon.FromHandle(hLargeIcons(0))
+            retIcon = CType(Icon.FromHandle(hLargeIcons(0)).Clone(), Icon)
         Else
-            retIcon = Icon.FromHandle(hSmallIcons(0))
+            retIcon = CType(Icon.FromHandle(hSmallIcons(0)).Clone(), Icon)
         End If
-        ' Only the local array slots are cleared. The returned Icon still refers to the same
-        ' handle.
+        ' The returned Icon owns its own copy, so both extracted handles are destroyed here.
+        DestroyIcon(hSmallIcons(0))
+        DestroyIcon(hLargeIcons(0))
         hSmallIcons(0) = IntPtr.Zero
         hLargeIcons(0) = IntPtr.Zero
 
@@ -317,6 +321,9 @@ Public Class Util
             If Not wres Is Nothing Then
                 wres.Close()
             End If
+            If TypeOf e Is System.Net.WebException AndAlso Not CType(e, System.Net.WebException).Response Is Nothing Then
+                CType(e, System.Net.WebException).Response.Close()
+            End If
             wreq = Nothing
             Return False
         End Try
@@ -333,8 +340,12 @@ Public Class Util
 
         End If
         log.Source = source
-        log.EnableRaisingEvents = True
-        log.WriteEntry(message)
+        Try
+            log.EnableRaisingEvents = True
+            log.WriteEntry(message)
+        Finally
+            log.Dispose()
+        End Try
     End Sub
 
 End Class 'Util
