@@ -418,32 +418,34 @@ Public MustInherit Class VoiceHandler
     ''' <summary>
     ''' Reads bytes from startIndex to endIndex inclusive, one char per byte, and stops at the first
     ''' byte that is not a letter, digit or underscore. Bytes "AB_1 x" read from 0 to 5 give "AB_1".
-    ''' A file shorter than endIndex gives "". Int16 limits offsets to 32767.
+    ''' A file that ends before endIndex gives "". Int16 limits offsets to 32767.
     ''' </summary>
     Protected Function getStringFromFile(ByVal filename As String, ByVal startIndex As Int16, ByVal endIndex As Int16) As String
-        Dim fstream As New FileStream(filename, FileMode.Open)
-        If fstream.Length < endIndex Then
-            fstream.Close()
-            Return ""
-        End If
-        fstream.Seek(startIndex, SeekOrigin.Begin)
-        Dim str As String = ""
-        Dim indx As Int16
-        Dim ch As Char
-        Dim exceptions As New ArrayList
-        exceptions.Add(Convert.ToChar("_"))
-        For indx = startIndex To endIndex
-            ' The byte value is used directly as the char code, with no text decoding.
-            ch = Convert.ToChar(fstream.ReadByte)
-            If Not Char.IsLetterOrDigit(ch) And Not exceptions.Contains(ch) Then
-                Exit For
-            Else
-                str &= ch
+        Dim fstream As New FileStream(filename, FileMode.Open, FileAccess.Read, FileShare.ReadWrite)
+        Try
+            If fstream.Length <= endIndex Then
+                Return ""
             End If
-        Next
-        fstream.Close()
-        exceptions.Clear()
-        Return str
+            fstream.Seek(startIndex, SeekOrigin.Begin)
+            Dim str As String = ""
+            Dim indx As Int16
+            Dim ch As Char
+            Dim exceptions As New ArrayList
+            exceptions.Add(Convert.ToChar("_"))
+            For indx = startIndex To endIndex
+                ' The byte value is used directly as the char code, with no text decoding.
+                ch = Convert.ToChar(fstream.ReadByte)
+                If Not Char.IsLetterOrDigit(ch) And Not exceptions.Contains(ch) Then
+                    Exit For
+                Else
+                    str &= ch
+                End If
+            Next
+            exceptions.Clear()
+            Return str
+        Finally
+            fstream.Close()
+        End Try
     End Function
 
     Public MustOverride Sub SetWorktype(ByVal folder As String, ByVal value As String)
