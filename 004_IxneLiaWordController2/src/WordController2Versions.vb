@@ -152,12 +152,14 @@ Public Class WordController2007
 			' A document that was not open is opened only for this save and closed again, so
 			' the caller finds it in the same open state as before.
 			openDocument(documentName)
-			_wordApplication.Documents.Item(FileUtil.ScrubFileName(documentName)).SaveAs(FileName:=documentName, FileFormat:=0)
-			closeDocument(documentName)
+			Try
+				_wordApplication.Documents.Item(FileUtil.ScrubFileName(documentName)).SaveAs(FileName:=documentName, FileFormat:=0)
+			Finally
+				closeDocument(documentName)
+			End Try
 		End If
 
-		' Written only when the save succeeded; an exception from SaveAs skips this line and,
-		' in the Else branch, the closeDocument call as well.
+		' Written only when the save succeeded; an exception from SaveAs skips this line.
 		Log.logEvent("End Word 2007 downconversion.")
 	End Sub
 
@@ -279,8 +281,11 @@ Public Class WordController2010
 		Else
 			' Opened only for the save and closed again, so the open state is unchanged.
 			openDocument(documentName)
-			_wordApplication.Documents.Item(FileUtil.ScrubFileName(documentName)).SaveAs(FileName:=documentName, FileFormat:=0)
-			closeDocument(documentName)
+			Try
+				_wordApplication.Documents.Item(FileUtil.ScrubFileName(documentName)).SaveAs(FileName:=documentName, FileFormat:=0)
+			Finally
+				closeDocument(documentName)
+			End Try
 		End If
 
 		Log.logEvent("End Word 2010 downconversion.")
@@ -401,8 +406,11 @@ Public Class WordController2016
 		Else
 			' Opened only for the save and closed again, so the open state is unchanged.
 			openDocument(documentName)
-			_wordApplication.Documents.Item(FileUtil.ScrubFileName(documentName)).SaveAs(FileName:=documentName, FileFormat:=0)
-			closeDocument(documentName)
+			Try
+				_wordApplication.Documents.Item(FileUtil.ScrubFileName(documentName)).SaveAs(FileName:=documentName, FileFormat:=0)
+			Finally
+				closeDocument(documentName)
+			End Try
 		End If
 
 		Log.logEvent("End Word 2016 downconversion.")
