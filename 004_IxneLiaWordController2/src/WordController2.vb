@@ -616,8 +616,7 @@ Public MustInherit Class WordController2
     End Function
 
     Public Sub setApplicationWindowState(ByVal windowState As WordWindowState)
-        'other option is to set it maximized.
-        Dim intWindowState As Integer = getWindowStateValue(WordWindowState.WINDOW_STATE_MINIMIZE)
+        Dim intWindowState As Integer = getWindowStateValue(windowState)
         Try
             If _wordApplication IsNot Nothing Then
                 _wordApplication.WindowState = intWindowState

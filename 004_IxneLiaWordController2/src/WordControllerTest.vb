@@ -144,8 +144,10 @@ Imports NUnit.Framework
         Assert.IsFalse(wc.documentOpen(report))
     End Sub
 
-    <Test()> Public Sub SetDocumentWindowState()
+    <Test()> Public Sub SetWindowStates()
         Dim report As String = NewReport("window.doc")
+        wc.setApplicationWindowState(WordWindowState.WINDOW_STATE_MAXIMIZE)
+        Assert.AreEqual(1, wc._wordApplication.WindowState)
         wc.setDocumentWindowState(report, WordWindowState.WordWindowStateMinimized)
         Assert.AreEqual(2, wc._wordApplication.Documents.Item(report).Windows.Item(1).WindowState)
         wc.setDocumentWindowState(report, WordWindowState.WordWindowStateVisible)
