@@ -605,10 +605,11 @@ Public Class WordController2003Test
             ' SOFTWARE\Microsoft\Office\11.0\Word\InstallRoot. The Path value is joined to
             ' "winword.exe" with no separator, so it must end with a backslash.
             officeRoot = RegistryUtil.GetValue("SOFTWARE\Microsoft\Office\" & GetWordApplicationVersion() & "\Word\InstallRoot", "Path")
-            Dim p As Process = Process.Start(officeRoot & "winword.exe", "/r")
-            ' WaitForExit returns False after 60000 ms (60 s) instead of throwing, so fixture
-            ' setup goes on even if the "/r" registration run of winword.exe has not finished.
-            p.WaitForExit(60000)
+            Using p As Process = Process.Start(officeRoot & "winword.exe", "/r")
+                ' WaitForExit returns False after 60000 ms (60 s) instead of throwing, so fixture
+                ' setup goes on even if the "/r" registration run of winword.exe has not finished.
+                p.WaitForExit(60000)
+            End Using
 
         End If
         Log.logEvent("Registered MS Word Application")
@@ -636,7 +637,7 @@ Public Class WordController2003Test
 
         ' A fresh copy for every test keeps bookmark and property edits from one test out of the
         ' next.
-        testDocumentFilename = TemporaryDirectory() & "WordControllerTest-1.doc"
+        testDocumentFilename = TemporaryDirectory() & "\WordControllerTest-1.doc"
         If File.Exists(testDocumentFilename) Then
             File.Delete(testDocumentFilename)
         End If
