@@ -34,31 +34,34 @@ Public Class WordControllerFactory
         Dim sOfficeVersion As String = ""
         Dim seperatorAsString As String = ""
         Try
-            sOfficeVersion = wordApp.Version
-            ' The version string is rewritten with the user's decimal separator so it converts
-            ' under their number format. For example, "16.0" with separator "," becomes "16,0",
-            ' which converts to 16.
-            seperatorAsString = GetValue("Control Panel\International\", "sDecimal", Nothing, AccessType.CurrentUser)
-            If Not seperatorAsString Is Nothing AndAlso Not seperatorAsString.Equals("") Then
-                sOfficeVersion = sOfficeVersion.Replace(".", seperatorAsString)
-            End If
-            _officeVersionNumber = CType(sOfficeVersion, Integer)
-        Catch ex As Exception
-            Log.logEvent("Unable to read decimal separator from Registry. " + ex.ToString())
-            ' If the registry read or the conversion fails, the raw Version value is converted
-            ' without any separator change.
-            _officeVersionNumber = wordApp.Version
-        Finally
-            Log.logEvent("Detected MS Word version: " & wordApp.Version & ", separator=" & seperatorAsString & ", sOfficeVersion=" & sOfficeVersion & ", _officeVersionNumber=" & _officeVersionNumber)
-        End Try
+            Try
+                sOfficeVersion = wordApp.Version
+                ' The version string is rewritten with the user's decimal separator so it converts
+                ' under their number format. For example, "16.0" with separator "," becomes "16,0",
+                ' which converts to 16.
+                seperatorAsString = GetValue("Control Panel\International\", "sDecimal", Nothing, AccessType.CurrentUser)
+                If Not seperatorAsString Is Nothing AndAlso Not seperatorAsString.Equals("") Then
+                    sOfficeVersion = sOfficeVersion.Replace(".", seperatorAsString)
+                End If
+                _officeVersionNumber = CType(sOfficeVersion, Integer)
+            Catch ex As Exception
+                Log.logEvent("Unable to read decimal separator from Registry. " + ex.ToString())
+                ' If the registry read or the conversion fails, the raw Version value is converted
+                ' without any separator change.
+                _officeVersionNumber = wordApp.Version
+            Finally
+                Log.logEvent("Detected MS Word version: " & wordApp.Version & ", separator=" & seperatorAsString & ", sOfficeVersion=" & sOfficeVersion & ", _officeVersionNumber=" & _officeVersionNumber)
+            End Try
 
-        Dim wdFormatDocument As String = 8
-        _wordStartUpFolder = wordApp.Options.DefaultFilePath(wdFormatDocument)
-        ' Quit(False) closes the probe instance without saving, so it doesn't stay running.
-        If wordApp IsNot Nothing Then
-            wordApp.Quit(False)
-        End If
-        wordApp = Nothing
+            Dim wdFormatDocument As String = 8
+            _wordStartUpFolder = wordApp.Options.DefaultFilePath(wdFormatDocument)
+        Finally
+            ' Quit(False) closes the probe instance without saving, so it doesn't stay running.
+            If wordApp IsNot Nothing Then
+                wordApp.Quit(False)
+            End If
+            wordApp = Nothing
+        End Try
     End Sub
     Public Shared ReadOnly Property wordStartUpFolder() As String
         Get
