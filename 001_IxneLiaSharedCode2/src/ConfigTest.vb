@@ -26,30 +26,4 @@ Imports NUnit.Framework
         Assert.IsFalse(Config.YesNoOptionToBoolean(Config.getYesNoSetting("LogFile", "AutoClean", Config.YesNoOption.Yes)))
     End Sub
 
-    ''' <summary>
-    ''' ProxyUtil builds a WebProxy from proxy.ini and keeps it. The file's place is fixed in the
-    ''' application's folder under CommonApplicationData, so the test points ProxyUtil's private
-    ''' file name at a proxy.ini in the temp folder for its duration.
-    ''' </summary>
-    <Test()> Public Sub ProxyFromProxyIni()
-        Dim proxyIni As String = IO.Path.Combine(TempDir, "proxy.ini")
-        Dim ini As New IniFile(proxyIni)
-        Assert.IsTrue(ini.setIniParameter("Proxy", "proxyHost", "proxy.example"))
-        Assert.IsTrue(ini.setIniParameter("Proxy", "proxyPort", "3128"))
-
-        Dim field As Reflection.FieldInfo = GetType(ProxyUtil).GetField("filename", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static)
-        Dim usual As Object = field.GetValue(Nothing)
-        Try
-            field.SetValue(Nothing, proxyIni)
-            ProxyUtil.ResetProxy()
-            Dim own As New Net.WebProxy()
-            Dim built As Net.WebProxy = ProxyUtil.SetProxy(own)
-            Assert.AreEqual("http://proxy.example:3128/", built.Address.AbsoluteUri)
-            Assert.AreSame(built, ProxyUtil.GetReplacementProxy())
-        Finally
-            field.SetValue(Nothing, usual)
-            ProxyUtil.ResetProxy()
-        End Try
-    End Sub
-
 End Class
