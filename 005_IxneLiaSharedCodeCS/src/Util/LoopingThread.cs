@@ -147,10 +147,10 @@ namespace IxneLia.SharedCodeCS.Util
 				thread = new Thread( new ThreadStart( this.Run ) );
 				thread.Name = this.Name;
 				thread.IsBackground = true;
-				thread.Start();
-				// Running is set before the loop could check it, but Run may see it late. The wait
+				// Running is set before the thread starts, so the loop always sees it. The wait
 				// below covers thread startup only.
 				this.state = States.Running;
+				thread.Start();
 				while( ThreadState.Unstarted == ( thread.ThreadState & ThreadState.Unstarted ) )
 				{
 					Log.logEvent( "Waiting for thread to start, " + ToString() );

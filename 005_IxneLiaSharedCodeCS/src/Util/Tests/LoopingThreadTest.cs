@@ -40,6 +40,21 @@ namespace IxneLia.SharedCodeCS.Util.Tests {
         } // LoopingThreadWorker
 
 
+        /// <summary>
+        /// This worker counts its loop and ends after the first.
+        /// </summary>
+        public class OneLoopWorker : LoopingThread
+        {
+            public int Loops;
+
+            public override bool DoLoop()
+            {
+                Loops++;
+                State = States.Stopping;
+                return true;
+            }
+        }
+
         #region Handlers
         private bool receivedStartedEvent;
         protected void Started(object sender, EventArgs e)
@@ -77,6 +92,37 @@ namespace IxneLia.SharedCodeCS.Util.Tests {
 
 
         } // StartAndStop
+
+        /// <summary>
+        /// After Start the thread loops, however soon it first looks at the state. Four threads
+        /// start workers at once, so that a new thread often runs before its starter goes on.
+        /// </summary>
+        [Test]
+        public void StartedThreadLoops()
+        {
+            int notLooped = 0;
+            Thread[] starters = new Thread[4];
+            for (int s = 0; s < starters.Length; s++)
+            {
+                starters[s] = new Thread(delegate()
+                {
+                    for (int i = 0; i < 100; i++)
+                    {
+                        OneLoopWorker worker = new OneLoopWorker();
+                        worker.Start();
+                        DateTime until = DateTime.Now.AddSeconds(1);
+                        while (worker.State != States.Stopped && DateTime.Now < until)
+                            Thread.Sleep(10);
+                        if (worker.Loops != 1)
+                            Interlocked.Increment(ref notLooped);
+                    }
+                });
+                starters[s].Start();
+            }
+            foreach (Thread starter in starters)
+                starter.Join();
+            Assert.AreEqual(0, notLooped);
+        } // StartedThreadLoops
 
         [Test]
         public void Stop_WaitUntilStopped_True_Interrupted()
