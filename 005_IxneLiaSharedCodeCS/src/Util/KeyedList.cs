@@ -121,8 +121,7 @@ namespace IxneLia.SharedCodeCS.Util
 				throw new ArgumentOutOfRangeException( "index" );
 
 			hashtable.Add( key, value );
-			// Unlike Add, this stores a DictionaryEntry, not the bare value.
-			arraylist.Insert( idx, new DictionaryEntry( key,value) );
+			arraylist.Insert( idx, value );
 		}
 		public void Remove( object key )
 		{

@@ -247,6 +247,19 @@ namespace IxneLia.SharedCodeCS.Util.Tests {
         } // Insert
 
 
+        [Test]
+        public void Insert_WithKey()
+        {
+            // The value inserted at index 1 is found there, by key and by position, and removed by key.
+            keyedList.Insert(1, "key4", "value4");
+            Assert.AreEqual("value4", keyedList[1]);
+            Assert.AreEqual(1, keyedList.IndexOf("key4"));
+            keyedList.Remove("key4");
+            Assert.AreEqual("value3", keyedList[1]);
+            Assert.IsFalse(keyedList.Contains("key4"));
+        } // Insert_WithKey
+
+
 
 
 
