@@ -32,8 +32,8 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 					keyY += sv2.VoiceId.PadLeft(PAD_COUNT, '0');
 					break;
 				case SortCriteria.SortFields.DictatingName:
-					keyX += ((sv1.voice.dictatingPhysician.lastName + " " + sv1.voice.dictatingPhysician.firstName).PadRight(PAD_COUNT));
-					keyY += ((sv2.voice.dictatingPhysician.lastName + " " + sv2.voice.dictatingPhysician.firstName).PadRight(PAD_COUNT));
+					keyX += ((sv1.voice.dictatingPhysician == null ? "" : sv1.voice.dictatingPhysician.lastName + " " + sv1.voice.dictatingPhysician.firstName).PadRight(PAD_COUNT));
+					keyY += ((sv2.voice.dictatingPhysician == null ? "" : sv2.voice.dictatingPhysician.lastName + " " + sv2.voice.dictatingPhysician.firstName).PadRight(PAD_COUNT));
 					break;
 				case SortCriteria.SortFields.Duration:
 					keyX += (sv1.voice.duration.PadLeft(PAD_COUNT, '0'));

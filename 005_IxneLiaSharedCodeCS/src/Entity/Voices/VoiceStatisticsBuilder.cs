@@ -94,7 +94,7 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 				case GroupBy.DictatingPhysician:
 					foreach (SuperVoice sv in voiceView)
 					{
-						if (!list.Contains(sv.voice.dictatingPhysician.id))
+						if (sv.voice.dictatingPhysician != null && !list.Contains(sv.voice.dictatingPhysician.id))
 							list.Add(sv.voice.dictatingPhysician.id);
 					}
 					break;
@@ -171,7 +171,7 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 						refinedVv = new VoiceView();
 						foreach (SuperVoice sv in voiceView)
 						{
-							if (sv.voice.dictatingPhysician.id == tmpPhysicianStr)
+							if (sv.voice.dictatingPhysician != null && sv.voice.dictatingPhysician.id == tmpPhysicianStr)
 								refinedVv.Add(sv.VoiceId, sv);
 						}
 

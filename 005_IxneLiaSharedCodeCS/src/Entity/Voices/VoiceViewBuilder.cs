@@ -543,7 +543,7 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 				{
 					// Entries are hidden rather than removed, so clearing the filter brings them
 					// back without rebuilding the pool.
-					if (current.voice.transAccount == accountName && current.voice.dictatingPhysician.id == physicianId)
+					if (current.voice.transAccount == accountName && current.voice.dictatingPhysician != null && current.voice.dictatingPhysician.id == physicianId)
 						current.Hidden = false;
 					else
 						current.Hidden = true;
@@ -563,7 +563,7 @@ namespace IxneLia.SharedCodeCS.Entity.Voices
 			{
 				foreach (SuperVoice current in PoolView.Values)
 				{
-					if (current.voice.dictatingPhysician.id == physicianId)
+					if (current.voice.dictatingPhysician != null && current.voice.dictatingPhysician.id == physicianId)
 						current.Hidden = false;
 					else
 						current.Hidden = true;

@@ -75,6 +75,14 @@ namespace IxneLia.SharedCodeCS.Entity.Voices.Tests
 			download.DoCall();
 			Managers.Grind(download.Result);
 			CollectionAssert.AreEqual(sorted, voices.PoolView.GetArrayList());
+
+			// A pool voice without a dictating physician is sorted, filtered and counted with the others.
+			Held("4200004").voice.dictatingPhysician = null;
+			voices.SortPool(SortCriteria.SortFields.DictatingName, SortCriteria.SortDirections.Ascending);
+			voices.FilterPool("", "P300");
+			Assert.IsTrue(Held("4200004").Hidden);
+			foreach (VoiceStatistics stats in voices.CalculateStatistics(voices.PoolView, VoiceStatisticsBuilder.GroupBy.DictatingPhysician))
+				Assert.IsNotEmpty(stats.Id);
 		}
 
 		[Test]
