@@ -518,13 +518,13 @@ Public Class FileUtil
     Public Overloads Shared Sub setAccessControlToFolderorFile(ByVal filePath As String)
         If (Not String.IsNullOrEmpty(filePath) AndAlso Directory.Exists(filePath)) Then
             Dim dSecurity As System.Security.AccessControl.DirectorySecurity = Directory.GetAccessControl(filePath)
-            Log.logEvent("Setting Full access control to folder" & filePath)
-            Dim everyoneAccount As System.Security.Principal.NTAccount = New System.Security.Principal.NTAccount("everyone")
+            Log.logEvent("Setting Modify access control for the machine's users to folder" & filePath)
+            Dim usersGroup As System.Security.Principal.SecurityIdentifier = New System.Security.Principal.SecurityIdentifier(System.Security.Principal.WellKnownSidType.BuiltinUsersSid, Nothing)
 
-            ' Create Access Rule And adding Full Control
+            ' Create Access Rule And adding Modify
             Dim ars As System.Security.AccessControl.FileSystemAccessRule = New System.Security.AccessControl.FileSystemAccessRule(
-                      everyoneAccount,
-                      System.Security.AccessControl.FileSystemRights.FullControl,
+                      usersGroup,
+                      System.Security.AccessControl.FileSystemRights.Modify,
                       System.Security.AccessControl.InheritanceFlags.ContainerInherit Or System.Security.AccessControl.InheritanceFlags.ObjectInherit,
                       System.Security.AccessControl.PropagationFlags.None,
                       System.Security.AccessControl.AccessControlType.Allow)
